@@ -1,0 +1,57 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents OpenCupFile As OpenFileDialog
+    Friend WithEvents SelectCupBtn As Button
+    Friend WithEvents ProgressBar1 As ProgressBar
+    Friend WithEvents CreateCupBtn As Button
+    Friend WithEvents Label1 As Label
+    Friend WithEvents TextBoxLat1 As TextBox
+    Friend WithEvents TextBoxLong2 As TextBox
+    Friend WithEvents TextBoxLat2 As TextBox
+    Friend WithEvents TextBoxLong1 As TextBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents APIKey As TextBox
+    Friend WithEvents CheckBox1 As CheckBox
+    Friend WithEvents SaveIniBtn As Button
+    Friend WithEvents RestoreButton As Button
+    Friend WithEvents Label3 As Label
+    Friend WithEvents ZoomTextBox1 As TextBox
+    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents ImageNum As TextBox
+    Friend WithEvents UnzipBtn As Button
+    Friend WithEvents ExitBtn As Button
+    Friend WithEvents SelectUnzipBtn As Button
+    Friend WithEvents OpenCUPXFile As OpenFileDialog
+    Friend WithEvents ReZipB1 As Button
+    Friend WithEvents OpenForRezip As OpenFileDialog
+    Friend WithEvents RezipBtn As Button
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents CupFileLabel As Label
+    Friend WithEvents CupFilePathLabel As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents CupXFileLabel As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents HelpButton1 As Button
+    Friend WithEvents Label9 As Label
+    Friend WithEvents APIButton As Button
+    Friend WithEvents CupXErrorProvider As ErrorProvider
+    Friend WithEvents ZipErrorProvider As ErrorProvider
+    Friend WithEvents CreateErrorProvider As ErrorProvider
+    Friend WithEvents CancelButton1 As Button
+    Friend WithEvents OKButton2 As Button
+    Friend WithEvents OkButton As Button
+    Friend WithEvents ResultButton As Button
+    Friend WithEvents VersionLabel As Label
+    Friend WithEvents OKButton3 As Button
+    Friend WithEvents InstructionsButton As Button
+    Friend WithEvents InsertButton As Button
+    Friend WithEvents APILabel As Label
+    Friend WithEvents AirportProcessing As Label
+    Friend WithEvents FixFile As Button
+    Friend WithEvents FixLxcCup As Button
+End Class
