@@ -9,7 +9,7 @@ Partial Public Class Form1
     Sub FixCupLxcFileFormatWork2()
         Dim NewOutArray(5000, 16), FileArray(5000, 16)
 
-        Dim ElevationCount, Elevationfile, FieldNum, fileline
+        Dim ElevationCount, Elevationfile, FieldNum, fileline, line, CommaLoc, FieldLen, ColNum
         Dim ElevationArray(5000), FieldArray(15, 2), LxCHeaderArray(20)
 
         If FixHeader > 1 And FixHeader <> 99 Then ' flag indicating first run of the new vs old header check

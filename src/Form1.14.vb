@@ -1,7 +1,7 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Dim t%, n, x, p, a1, a2, a3, a4, MyFile2, n1, n2
+    Dim t%
 
     Private Sub CheckImagesUsed2()
         Dim WayPointName(10000) As Object, ProtectedImage(10000) As Object, UnreferencedImage(10000) As Object, MyFile As Object, y As Object, z As Object

@@ -105,7 +105,6 @@ Partial Public Class Form1
     Dim FileName2
     Dim ImageFolderLocationRoot
     ReadOnly fc
-    ReadOnly f
     Dim p
     Dim ImageUrl As String
     Dim ImageData As Byte()
