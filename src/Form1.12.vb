@@ -24,6 +24,8 @@ Partial Public Class Form1
 #Enable Warning BC42016 ' Conversion from 'String' to 'Object' is implied.
         Dim cupfile = fso.OpenTextFile(CupPathName & CupFileName, 1, True)
         Dim FieldTranslateFiles = fso.OpenTextFile(CupPathName & "FormatKey.txt", 1, True)
+        ' An .lxc file's extra first line comes before the column header.
+        If CupFileExtn = ".LXC" Then cupfile.ReadLine()
         ' Skips the four header lines of the key file; mapping lines start on the fifth.
         line = FieldTranslateFiles.ReadLine
         line = FieldTranslateFiles.ReadLine
@@ -70,7 +72,7 @@ Partial Public Class Form1
 
             If InStr(1, line, ","""",") > 0 Then
                 line = line
-                line = Replace(line, ","""",", ",")
+                line = Replace(line, ","""",", ",,")
             End If
 
             If line <> "" Then
@@ -186,9 +188,9 @@ Partial Public Class Form1
                     FieldNum = FieldNum + 1
                 Loop
 
-                ' A key value of X writes ",," without reading any source column.
+                ' A key value of X writes an empty field (",") without reading any source column.
                 If UCase(FieldLocNum) = "X" Then
-                    NewOutArray(xx, RecNum) = ",,"
+                    NewOutArray(xx, RecNum) = ","
                     GoTo NextField
                 End If
 

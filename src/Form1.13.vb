@@ -12,7 +12,7 @@ Partial Public Class Form1
         GoogleLat = ConvertSeeYouLatOrLongToDecimalDegrees(Lat1)
         GoogleLong = ConvertSeeYouLatOrLongToDecimalDegrees(Long1)
         ' %2C is the URL-encoded comma between latitude and longitude.
-        website = "https://maps.googleapis.com/maps/api/elevation/json?locations=" & GoogleLat & "%2C" & GoogleLong & "&key=" & GoogleAPIKey
+        website = GoogleMapsApiSite & "/maps/api/elevation/json?locations=" & GoogleLat & "%2C" & GoogleLong & "&key=" & GoogleAPIKey
         Try
             WebElevationRetrieved = xxx.DownloadString(website)
         Catch exx As WebException

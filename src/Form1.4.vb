@@ -99,6 +99,13 @@ Partial Class Form1
     End Sub
 
     ''' <summary>
+    ''' The code splits paths at "\", so a chosen file's "/" separators (Mono's dialogs) become "\".
+    ''' </summary>
+    Private Sub FileDialog_FileOk(sender As Object, e As ComponentModel.CancelEventArgs) Handles OpenCupFile.FileOk, OpenCUPXFile.FileOk, OpenForRezip.FileOk
+        sender.FileName = Replace(sender.FileName, "/", "\")
+    End Sub
+
+    ''' <summary>
     ''' Doubling % stops cmd from reading parts of a path as variable references, so "50%off
     ''' Pics.zip" is written as "50%%off Pics.zip".
     ''' </summary>
@@ -169,7 +176,7 @@ Partial Class Form1
                 MyFile.CLose()
                 ' Wait is True with timeout -1, so this blocks until the batch finishes and
                 ' the result message only appears once the file is written.
-                t = Shell(Strings.Left(CupXName, InStrRev(CupXName, "\")) & "CombineBinaryFiles.bat", AppWinStyle.Hide, True, -1)
+                t = Shell("cmd.exe /c """ & Strings.Left(CupXName, InStrRev(CupXName, "\")) & "CombineBinaryFiles.bat""", AppWinStyle.Hide, True, -1)
             Else
                 AirportProcessing.Text = "Processing Binary File Group - Please Wait..."
                 AirportProcessing.Update()
@@ -179,7 +186,7 @@ Partial Class Form1
                 ' followed by the waypoint archive.
                 MyFile.writeline("copy /b """ & EscapeForBatch(strPicsZip) & Chr(34) & " + " & Chr(34) & EscapeForBatch(strCupZip) & Chr(34) & " " & Chr(34) & EscapeForBatch(CupXName) & Chr(34))
                 MyFile.CLose()
-                t = Shell(Strings.Left(CupXName, InStrRev(CupXName, "\")) & "CombineBinaryFiles.bat", AppWinStyle.Hide, True, -1)
+                t = Shell("cmd.exe /c """ & Strings.Left(CupXName, InStrRev(CupXName, "\")) & "CombineBinaryFiles.bat""", AppWinStyle.Hide, True, -1)
             End If
             AirportProcessing.Text = ""
             AirportProcessing.Update()

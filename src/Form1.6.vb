@@ -187,7 +187,7 @@ Partial Public Class Form1
                     a = ""
                 End If
 
-                website = "https://maps.googleapis.com/maps/api/staticmap?maptype=satellite&center=" & SearchLat & "," & SearchLong & "&zoom=" & t2 & "&size=480x360&format=jpg" & c & "&key=" & GoogleAPIKey
+                website = GoogleMapsApiSite & "/maps/api/staticmap?maptype=satellite&center=" & SearchLat & "," & SearchLong & "&zoom=" & t2 & "&size=480x360&format=jpg" & c & "&key=" & GoogleAPIKey
 
                 MyFile.writeline(WPName & "-" & website)
                 strHDLocation = ImageFolderLocation & ImageLat & ImageLong & "-" & Trim(WPName) & "-Z" & t2 & ".jpg"

@@ -282,7 +282,7 @@ Partial Public Class Form1
                 a = MyDataFile.Readline
 
                 If InStr(1, a, ","""",") > 0 Then
-                    a = Replace(a, ","""",", ",", 1)
+                    a = Replace(a, ","""",", ",,", 1)
                 End If
 
                 ' Once the task section begins, tt stays 1 and lines are copied without field

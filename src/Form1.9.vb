@@ -212,7 +212,7 @@ Partial Public Class Form1
         MyFile.CLose()
         ' Waiting for the batch to finish keeps the status text until the combined file is
         ' written.
-        t = Shell(Strings.Left(strCupxFile, InStrRev(strCupxFile, "\")) & "CombineBinaryFiles.bat", AppWinStyle.Hide, True)
+        t = Shell("cmd.exe /c """ & Strings.Left(strCupxFile, InStrRev(strCupxFile, "\")) & "CombineBinaryFiles.bat""", AppWinStyle.Hide, True)
         AirportProcessing.Text = ""
         AirportProcessing.Update()
 
@@ -289,7 +289,7 @@ Partial Public Class Form1
             End If
             If SearchLat <> 0 And APILabel.Text IsNot "" Then
                 b = "&markers=color:red|label:" & StyleType & "|" & SearchLat & " " & SearchLong & "&sensor = False"
-                website = "https://maps.googleapis.com/maps/api/staticmap?maptype=satellite" &
+                website = GoogleMapsApiSite & "/maps/api/staticmap?maptype=satellite" &
                           "&center=" & SearchLat & "," & SearchLong & "&zoom=" & Zoom2 & "&size=360x360&format=jpg" & b & "&key=" & GoogleAPIKey
                 GettingGoogleImage(website)
 

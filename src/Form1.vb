@@ -116,6 +116,10 @@ Partial Public Class Form1
     ''' form shares this one client.
     ''' </summary>
     ReadOnly client As HttpClient = New HttpClient()
+    ''' <summary>
+    ''' The Google Maps web services' site; GOOGLE_MAPS_API_SITE points it at another server.
+    ''' </summary>
+    ReadOnly GoogleMapsApiSite As String = If(Environ("GOOGLE_MAPS_API_SITE"), "https://maps.googleapis.com")
     Dim a2
     Dim a3
     ReadOnly a5
