@@ -152,7 +152,6 @@ Partial Public Class Form1
     ''' the controls vanish before blocking work such as the Notepad wait.
     ''' </summary>
     Public Sub MakeAllInvisible()
-        UnzipBtn.Visible = False
         OkButton.Visible = False
         OKButton2.Visible = False
         OKButton3.Visible = False

@@ -14,6 +14,7 @@ Module Driver
     Public ReadOnly RepoRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../.."))
     Public Const ApiKey As String = "AIzaTestKeyForTheStandIn0123456789abcd"
     Public ReadOnly MessageBoxTexts As New List(Of String)
+    Public Const Header As String = "name,code,country,lat,lon,elev,style,rwdir,rwlen,rwwidth,freq,desc,date,userdata,pics"
     Private standIn As Process
     Private watchdog As Timer
 
@@ -50,6 +51,8 @@ Module Driver
     Private Sub StartStandIns()
         Dim stubs = Path.Combine(RepoRoot, "stubs", "bin")
         Environment.SetEnvironmentVariable("PATH", stubs & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        ' Mono starts a managed program found on PATH under its bare name, so it must be in the working folder too.
+        Environment.CurrentDirectory = stubs
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
@@ -98,6 +101,23 @@ Module Driver
 
     Function Field(form As Form1, name As String) As Object
         Return GetType(Form1).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(form)
+    End Function
+
+    ''' <summary>Alps.cup, of three waypoints and a task, made into Alps Updated.cupx by Create CupX File; its path.</summary>
+    Function CreateCupX(home As String) As String
+        Dim cup = Path.Combine(home, "Alps.cup")
+        File.WriteAllLines(cup, {Header,
+            """Alpha Field"",""ALPHA"",DE,4735.100N,01020.250E,820.0m,2,090,800.0m,20.0m,""123.500"",""Grass strip"",,,",
+            """Bravo Hill"",""BRAVO"",DE,4755.100N,01020.250E,980.0m,3,,,,"""",""Hill top"",,,",
+            """Charlie"",""CHARL"",AT,4712.300N,01105.700E,1200.0m,1,,,,,,,,",
+            "-----Related Tasks-----", """Alps Task"",""???"",""ALPHA"",""BRAVO"",""ALPHA"""})
+        WriteIni(home, cup)
+        Using form = StartForm()
+            Click(form, "CreateCupBtn")
+            Assert.Empty(MessageBoxTexts)
+            Assert.Contains("3 Waypoints have been included", Result(form))
+        End Using
+        Return Path.Combine(home, "Alps Updated.cupx")
     End Function
 
     ''' <summary>The two zip archives a .cupx joins: pictures, then points (each ends with its 22-byte end record).</summary>
