@@ -247,7 +247,6 @@ Done:
 
         AirportProcessing.Text = ""
 
-        client.Dispose()
 
         MyFile.close()
 

@@ -18,6 +18,19 @@ Public Class GoogleMapsTests
     End Sub
 
     <Fact>
+    Public Sub ASecondCreateInOneSessionDownloadsFreshImages()
+        Dim home = NewHome()
+        CreateCupX(home)
+        Using form = StartForm()
+            Click(form, "CreateCupBtn")
+            Click(form, "OkButton")
+            Click(form, "CreateCupBtn")
+        End Using
+        Dim images = Directory.GetFiles(Path.Combine(home, "Downloaded Google Images")).Select(Function(f) Convert.ToBase64String(File.ReadAllBytes(f)))
+        Assert.Equal(6, images.Distinct().Count())
+    End Sub
+
+    <Fact>
     Public Sub FormatFixFillsAnEmptyElevationAndListsIt()
         Dim home = NewHome()
         Dim cup = Path.Combine(home, "Club.cup")
