@@ -6,8 +6,12 @@ Public Class StartTests
         Using form = StartForm()
             Assert.True(File.Exists(Path.Combine(home, "Documents", "CupX Tools", "CupX Tools.ini")))
             Assert.Contains("You MUST have a valid Google Maps API Key", Result(form))
-            Assert.True(Control(form, "InsertButton").Visible)
+            Click(form, "InsertButton")
+            Control(form, "APIKey").Text = ApiKey & "X"
+            Click(form, "OKButton3")
+            Assert.False(Control(form, "InsertButton").Visible)
         End Using
+        Assert.Contains("GoogleAPIKey = " & ApiKey & "X", File.ReadAllText(Path.Combine(home, "Documents", "CupX Tools", "CupX Tools.ini")))
 
         Dim cup = Path.Combine(home, "Alps.cup")
         File.WriteAllText(cup, "name,code,country,lat,lon,elev,style,rwdir,rwlen,rwwidth,freq,desc,date,userdata,pics" & vbCrLf)

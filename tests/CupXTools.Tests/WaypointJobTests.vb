@@ -88,7 +88,7 @@ Public Class WaypointJobTests
             File.WriteAllText(cup, File.ReadAllText(cup).Replace("""4735N01020E-Alpha", """own.jpg;4735N01020E-Alpha"))
             Click(form, "UnzipBtn")
             Click(form, "OKButton2")
-            Assert.Contains("Alps Updated Unpacked Updated.cup", Result(form))
+            Assert.EndsWith(vbCrLf & "Alps Updated Unpacked Updated.cup", Result(form))
         End Using
         Dim pictures = CupXArchives(Path.Combine(unpacked, "Alps Updated Unpacked Updated.cupx"))(0)
         Assert.Equal(7, pictures.Entries.Count)
