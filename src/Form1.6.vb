@@ -247,7 +247,6 @@ Done:
 
         AirportProcessing.Text = ""
 
-
         MyFile.close()
 
         Exit Sub

@@ -3,12 +3,6 @@
 ' A map renderer is not rebuilt: a static map is a plain picture of the requested size with the centre,
 ' zoom and marker label written on it. There is no terrain data here either: an elevation is worked
 ' out from the coordinates alone.
-Imports System.Drawing
-Imports System.Drawing.Imaging
-Imports System.Globalization
-Imports System.IO
-Imports System.Net
-Imports System.Text
 
 Module GoogleMapsStandIn
 

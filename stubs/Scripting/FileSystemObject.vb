@@ -1,8 +1,6 @@
 ' Stand-in for the Windows COM object Scripting.FileSystemObject, which Mono does not have.
 ' CreateObject("Scripting.FileSystemObject") finds this class by its ProgId in the program's folder.
 ' It holds only the members that CupX Tools calls.
-Imports System.IO
-Imports System.Runtime.InteropServices
 
 <ProgId("Scripting.FileSystemObject")>
 Public Class FileSystemObject

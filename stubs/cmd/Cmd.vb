@@ -1,8 +1,6 @@
 ' Stand-in for Windows' cmd.exe, which Mono cannot start a .bat file without.
 ' It runs "cmd.exe /c <batch file>" for the batches CupX Tools writes: it skips "@echo off" and carries
 ' out each line copy /b "A" + "B" [+ "C"] "D" by joining the files byte for byte into D.
-Imports System.IO
-Imports System.Text.RegularExpressions
 
 Module Cmd
 

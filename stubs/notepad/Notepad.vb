@@ -1,6 +1,5 @@
 ' Stand-in for Windows' Notepad: it prints the file it was asked to open and exits at once,
 ' as a user who closes Notepad without changes.
-Imports System.IO
 
 Module Notepad
 

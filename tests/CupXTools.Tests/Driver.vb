@@ -1,9 +1,3 @@
-Imports System.IO.Compression
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Reflection
-Imports CupX_Tools
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -98,10 +92,6 @@ Module Driver
         Click(form, name)
         answer.Stop()
     End Sub
-
-    Function Field(form As Form1, name As String) As Object
-        Return GetType(Form1).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(form)
-    End Function
 
     ''' <summary>Alps.cup, of three waypoints and a task, made into Alps Updated.cupx by Create CupX File; its path.</summary>
     Function CreateCupX(home As String) As String
