@@ -254,9 +254,8 @@ Partial Class Form1
             Me.Refresh()
             CancelButton1.Visible = True
             HelpButton1.Select()
-            ' This is the selected file's folder without the "Unpacked Data\" suffix used when
-            ' unpacking.
-            TextFilePath = Trim(Strings.Left(CupXFileLabel.Text, InStrRev(CupXFileLabel.Text, "\")))
+            ' This is the unpacked file's folder, whose Protected Images the run reads.
+            TextFilePath = CupFilePathLabel.Text
             ResultText = "This routine will ADD Google Images if they are missing and/or include any CUSTOM IMAGES that you have added to the " & TextFilePath & "Protected Images folder" & vbCrLf & vbCrLf & "Any images from the OLD CupX file will be PRESERVED in the new CupX file, and your original file will not be changed in any way." & vbCrLf & vbCrLf & "Clicking OK will open your just unpacked file " & vbCrLf & CupFilePathLabel.Text & CupFileLabel.Text & " for editing, so you can add any new image names to the waypoint file. Please remember to separate images with a ; " & vbCrLf & vbCrLf & "MAKE SURE YOU COPY ANY NEW IMAGES FOR INCLUSION INTO THE PROTECTED IMAGES FOLDER BEFORE CONTINUING!"
             ProgressBar1.Refresh()
             ResultButton.Location = New Point(CInt(Width * 0.1), CInt(Height * 0.16))

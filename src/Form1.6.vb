@@ -177,7 +177,7 @@ Partial Public Class Form1
                     If Not File.Exists(ImageFolderLocation & a) And Not a = "" Then 'Copy Qualifed existing Images into Newly Masked Protected Files
                         If File.Exists(ImageFolderLocation2 & a) Then
                             File.Copy(ImageFolderLocation2 & a, ImageFolderLocation & a)
-                            i = i + 1
+                            PreserveImageCount += 1
                             GoTo Done6
                         End If 'Copy Qualified Images from Protected Images
                         a = a

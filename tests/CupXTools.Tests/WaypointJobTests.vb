@@ -87,7 +87,9 @@ Public Class WaypointJobTests
             Dim cup = Path.Combine(unpacked, "Alps Updated Unpacked.cup")
             File.WriteAllText(cup, File.ReadAllText(cup).Replace("""4735N01020E-Alpha", """own.jpg;4735N01020E-Alpha"))
             Click(form, "UnzipBtn")
+            Assert.Contains("added to the " & Win(unpacked) & "\Protected Images folder", Result(form))
             Click(form, "OKButton2")
+            Assert.Contains("6 New GOOGLE IMAGES have been downloaded And inserted! 1 New CUSTOM IMAGE/S have been inserted as well!", Result(form))
             Assert.EndsWith(vbCrLf & "Alps Updated Unpacked Updated.cup", Result(form))
         End Using
         Dim pictures = CupXArchives(Path.Combine(unpacked, "Alps Updated Unpacked Updated.cupx"))(0)
