@@ -93,8 +93,11 @@ Module Driver
         answer.Stop()
     End Sub
 
-    ''' <summary>Alps.cup, of three waypoints and a task, made into Alps Updated.cupx by Create CupX File; its path.</summary>
-    Function CreateCupX(home As String) As String
+    ''' <summary>
+    ''' Alps.cup, of three waypoints and a task, made into Alps Updated.cupx by Create CupX File; its path. With a box
+    ''' (Lat1, Long1, Lat2, Long2), the boundaries are typed in and ticked first, and the file is named after the box.
+    ''' </summary>
+    Function CreateCupX(home As String, Optional box As String() = Nothing) As String
         Dim cup = Path.Combine(home, "Alps.cup")
         File.WriteAllLines(cup, {Header,
             """Alpha Field"",""ALPHA"",DE,4735.100N,01020.250E,820.0m,2,090,800.0m,20.0m,""123.500"",""Grass strip"",,,",
@@ -103,11 +106,18 @@ Module Driver
             "-----Related Tasks-----", """Alps Task"",""???"",""ALPHA"",""BRAVO"",""ALPHA"""})
         WriteIni(home, cup)
         Using form = StartForm()
+            If box IsNot Nothing Then
+                Dim boxes = {"TextBoxLat1", "TextBoxLong1", "TextBoxLat2", "TextBoxLong2"}
+                For i = 0 To 3
+                    Control(form, boxes(i)).Text = box(i)
+                Next
+                CType(Control(form, "CheckBox1"), CheckBox).Checked = True
+            End If
             Click(form, "CreateCupBtn")
             Assert.Empty(MessageBoxTexts)
-            Assert.Contains("3 Waypoints have been included", Result(form))
+            Assert.Contains(" Waypoints have been included", Result(form))
         End Using
-        Return Path.Combine(home, "Alps Updated.cupx")
+        Return Path.Combine(home, "Alps Updated" & If(box Is Nothing, "", " Box " & String.Join("", box)) & ".cupx")
     End Function
 
     ''' <summary>The two zip archives a .cupx joins: pictures, then points (each ends with its 22-byte end record).</summary>

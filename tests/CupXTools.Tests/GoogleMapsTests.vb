@@ -18,6 +18,19 @@ Public Class GoogleMapsTests
     End Sub
 
     <Fact>
+    Public Sub CreateCupXWithBoundariesKeepsOnlyTheWaypointsInsideTheBox()
+        Dim home = NewHome()
+        Dim cupx = CreateCupX(home, {"46N", "009E", "47N", "010E"})
+        Dim names = File.ReadAllLines(Path.Combine(home, "Alps Updated Box 46N009E47N010E.cup")).Skip(1).Take(3).Select(Function(l) l.Split(","c)(0))
+        Assert.Equal({"""Alpha Field""", """Bravo Hill""", "-----Related Tasks-----"}, names)
+        Dim archives = CupXArchives(cupx)
+        Assert.Equal(4, archives(0).Entries.Count)
+        Using points As New StreamReader(archives(1).GetEntry("points.cup").Open())
+            Assert.DoesNotContain("Charlie", points.ReadToEnd())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ASecondCreateInOneSessionDownloadsFreshImages()
         Dim home = NewHome()
         CreateCupX(home)
