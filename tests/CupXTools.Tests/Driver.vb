@@ -95,7 +95,8 @@ Module Driver
 
     ''' <summary>
     ''' Alps.cup, of three waypoints and a task, made into Alps Updated.cupx by Create CupX File; its path. With a box
-    ''' (Lat1, Long1, Lat2, Long2), the boundaries are typed in and ticked first, and the file is named after the box.
+    ''' (Lat1, Long1, Lat2, Long2), the boundaries are typed in and ticked first, and the file is named after the box;
+    ''' the tests' box keeps Alpha and Bravo.
     ''' </summary>
     Function CreateCupX(home As String, Optional box As String() = Nothing) As String
         Dim cup = Path.Combine(home, "Alps.cup")
@@ -115,7 +116,7 @@ Module Driver
             End If
             Click(form, "CreateCupBtn")
             Assert.Empty(MessageBoxTexts)
-            Assert.Contains(" Waypoints have been included", Result(form))
+            Assert.Contains(If(box Is Nothing, "3", "2") & " Waypoints have been included", Result(form))
         End Using
         Return Path.Combine(home, "Alps Updated" & If(box Is Nothing, "", " Box " & String.Join("", box)) & ".cupx")
     End Function
