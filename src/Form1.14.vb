@@ -42,6 +42,8 @@ Partial Public Class Form1
         MyFile2 = fso.CreateTextFile(DirPath + "Images REFERENCED in the " + FileName1 + " Cup File.txt")
         MyFile3 = fso.CreateTextFile(DirPath + "Images in the Protected Folder.txt")
 
+        ' A waypoint file that has not been made into a CupX file yet has no Protected Images folder.
+        If Not IO.Directory.Exists(ProtectedPath) Then IO.Directory.CreateDirectory(ProtectedPath)
         Dim folder = fso.GetFolder(ProtectedPath)
 
         ' Progress moves through 1, 3, 6 and 10 of this maximum of 10 as each stage finishes.
@@ -200,7 +202,7 @@ doitagain:
 
         x = 1
         ' ImageNotReferenced is the next free slot, not the count, so the count is
-        ' ImageNotReferenced - 1 wherever it is reported.
+        ' ImageNotReferenced - 1 wherever it is reported, and the list ends before that slot.
         ImageNotReferenced = 1
 
         Do While x <> NumberOfProtectedImages + 1
@@ -212,7 +214,7 @@ doitagain:
             p = 1
             n = 1
 
-            Do While p <> NumberOfProtectedImages And n <> NumberOfWaypoints + ReferencedImagesInWaypointFile + 2
+            Do While p <> NumberOfProtectedImages + 1 And n <> NumberOfWaypoints + ReferencedImagesInWaypointFile + 2
 
                 ' loop through all photo image names in the waypoint file name
 
@@ -259,7 +261,7 @@ doitagain:
         MyFile3 = fso.CreateTextFile(DirPath + "Images NOT REFERENCED in the " + FileName1 + " Cup File.txt")
         MyFile3.writeline("These " + (ImageNotReferenced - 1).ToString + " Images are NOT REFERENCED in the Waypoint File " + FileName1 + vbCrLf)
 
-        Do While n <> ImageNotReferenced + 1
+        Do While n <> ImageNotReferenced
 
             MyFile3.writeline(UnreferencedImage(n))
             n = n + 1
@@ -399,7 +401,7 @@ doitagain:
 
         If a3 = "E" Or a3 = "W" Then IsGoogleImage += 1
 
-        If a4 > Len(a) - 8 Then IsGoogleImage += 1
+        If a4 > 0 And a4 > Len(a) - 8 Then IsGoogleImage += 1
 
     End Sub
 

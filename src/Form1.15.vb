@@ -10,7 +10,7 @@ Partial Public Class Form1
         If response.IsSuccessStatusCode Then
             ImageData = Await response.Content.ReadAsByteArrayAsync
 
-            ImageContentType = response.Content.Headers.ContentType.MediaType
+            ImageContentType = response.Content.Headers.ContentType?.MediaType
         End If
     End Function
 

@@ -120,7 +120,7 @@ Partial Public Class Form1
             t2 = ZoomLevel + ZoomStep - 1 + t1 - 1
             t4 = ""
             CheckForDeletion = OriginalData(n, 15)
-            If CheckForDeletion IsNot "" Then
+            If CheckForDeletion <> "" Then
                 CheckForDeletion = Mid(CheckForDeletion, 2, Len(CheckForDeletion) - 2)
             End If
 
@@ -204,7 +204,7 @@ Partial Public Class Form1
                     If response.StatusCode = HttpStatusCode.NotFound Then
                         MsgBox(WPName & " Image Not Found!")
                         MyFile.writeline(WPName & " Image Download Failed! - " & website)
-                        GoTo Done
+                        Exit Do
                     Else
                         MsgBox(WPName & " Image Download Timed Out!")
                         MyFile.writeline(WPName & " Image Download Timed Out - " & website)
@@ -236,7 +236,7 @@ Done6:
 
             Loop
 
-            OriginalData(n, 15) = """" & Strings.Left(t4, Len(t4) - 1) & """"
+            OriginalData(n, 15) = """" & Strings.Left(t4, Math.Max(Len(t4) - 1, 0)) & """"
 
             GoTo Done
 

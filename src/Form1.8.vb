@@ -178,8 +178,11 @@ Load_Map:
             ' default picture is shown.
             If FileLen(Environ("USERPROFILE") & "\CupXMapImage.jpg") > 10 Then
                 oFileStream = New FileStream(Environ("USERPROFILE") & "\CupXMapImage.jpg", FileMode.Open, FileAccess.Read)
-                PictureBox1.Image = Image.FromStream(oFileStream)
-                oFileStream.Close()
+                ' The copy in a new Bitmap no longer needs the stream, which is closed even when
+                ' the file is not a picture.
+                Using oFileStream
+                    PictureBox1.Image = New Bitmap(Image.FromStream(oFileStream))
+                End Using
                 ' The Tag records which picture is currently shown.
                 PictureBox1.Tag = "CupXMapImage"
             Else

@@ -22,17 +22,17 @@ Partial Public Class Form1
         MyDataFile.Writeline("Lat2 = " & TextBoxLat2.Text)
         MyDataFile.Writeline("Long1 = " & TextBoxLong1.Text)
         MyDataFile.Writeline("Long2 = " & TextBoxLong2.Text)
-        If ZoomTextBox1.Text Is Nothing Then
+        If ZoomTextBox1.Text = "" Then
             ZoomTextBox1.Text = "13"
         End If
         MyDataFile.Writeline("ZoomLevel = " & ZoomTextBox1.Text)
-        If ImageNum.Text Is Nothing Then
+        If ImageNum.Text = "" Then
             ImageNum.Text = "1"
         End If
         MyDataFile.Writeline("NumImages = " & ImageNum.Text)
         MyDataFile.Writeline("UseBoundaries = " & CheckBox1.Checked)
         MyDataFile.Writeline("ElevationAPIActive = " & CheckBox2.Checked)
-        If ZoomStepTextBox.Text Is Nothing Then
+        If ZoomStepTextBox.Text = "" Then
             ZoomStepTextBox.Text = "1"
         End If
         MyDataFile.Writeline("ZoomStep = " & ZoomStepTextBox.Text)
@@ -110,7 +110,7 @@ Partial Public Class Form1
         ' A header file is written only when bytes come before the first headerToFind2.
         If x0 > 1 Then
             ReDim dataGotten0(CD - 1)
-            Array.Copy(fileBytes, dataGotten0, CD - 1)
+            Array.Copy(fileBytes, dataGotten0, CD)
             MyFile6 = TextFilePath & CupXName & " CupX Header.txt"
             My.Computer.FileSystem.WriteAllBytes(MyFile6, dataGotten0, False)
         End If
@@ -304,7 +304,7 @@ Partial Public Class Form1
 
                 If IO.File.Exists(Environ("USERPROFILE") & "\CupXMapImage.jpg") Then
                     Dim stream As New System.IO.FileStream(Environ("USERPROFILE") & "\CupXMapImage.jpg", IO.FileMode.Open, IO.FileAccess.Read)
-                    PictureBox1.Image = System.Drawing.Image.FromStream(stream)
+                    PictureBox1.Image = New Bitmap(System.Drawing.Image.FromStream(stream))
                     stream.Close()
                     PictureBox1.Tag = "CupXMapImage"
                     PictureBox1.Refresh()
