@@ -13,7 +13,7 @@ Partial Public Class Form1
     Sub FixCupLxcFileFormat()
         ' Takes the last four characters in upper case, so ".cup" and ".lxc" match as well.
         a = UCase(Microsoft.VisualBasic.Right(CupFileName, 4))
-        If OpenCupFile.FileName = "" AndAlso a <> ".CUP" AndAlso a <> ".LXC" Then
+        If OpenCupFile.FileName = "" OrElse (a <> ".CUP" AndAlso a <> ".LXC") Then
             ResultText = "You must select a .CUP or .LXC file!" & vbNewLine _
            & vbNewLine _
            & "Click Cancel to Abort, then try again...." & vbNewLine _
@@ -150,7 +150,7 @@ Partial Public Class Form1
         OKButton6.Visible = True
         OKButton6.BringToFront()
         FinishedProcess(ResultText)
-        OkButton.Select()
+        OKButton6.Select()
     End Sub
 
 End Class

@@ -7,10 +7,12 @@ Partial Public Class Form1
     ''' Left(name, Len - 4) assumes a four-character extension such as ".cup".
     ''' </summary>
     Sub FixCupLxcFileFormatWork2()
-        Dim NewOutArray(5000, 16), FileArray(5000, 16)
+        ' One row for each line of the source file.
+        Dim LineCount = IO.File.ReadAllLines(CupPathName & CupFileName).Length
+        Dim NewOutArray(LineCount, 16), FileArray(LineCount, 16)
 
         Dim ElevationCount, Elevationfile, FieldNum, fileline, line, CommaLoc, FieldLen, ColNum
-        Dim ElevationArray(5000), FieldArray(15, 2), LxCHeaderArray(20)
+        Dim ElevationArray(LineCount), FieldArray(15, 2), LxCHeaderArray(20)
 
         If FixHeader > 1 And FixHeader <> 99 Then ' flag indicating first run of the new vs old header check
             Dim download = Process.Start("notepad.exe", """" & CupPathName & "FormatKey.txt""") ' open key file in notepad so user may open it
@@ -39,8 +41,10 @@ Partial Public Class Form1
             End If
 
             ' Each key line is the field name, one space, then the source column number or X. For
-            ' example, "elev 6" gives name "elev" and column "6".
+            ' example, "elev 6" gives name "elev" and column "6". A line without a space, such as a
+            ' blank one, is skipped.
             CommaLoc = InStr(1, line, " ")
+            If CommaLoc = 0 Then Continue Do
             FieldArray(RecordCount, 1) = Microsoft.VisualBasic.Mid(line, 1, CommaLoc - 1)
             FieldArray(RecordCount, 2) = Trim(Microsoft.VisualBasic.Mid(line, CommaLoc, 200))
 
@@ -77,13 +81,14 @@ Partial Public Class Form1
 
             If line <> "" Then
 
-                ' From a line starting with "-" onward, the rest of the file is joined into Oldcup
-                ' with no separators, and no more waypoint rows are parsed.
+                ' From a line starting with "-" onward, the rest of the file (the task section) is
+                ' kept in Oldcup, line by line, and written after the waypoints. No more waypoint rows
+                ' are parsed.
                 If Microsoft.VisualBasic.Left(line, 1) = "-" Then
                     Oldcup = line
                     Do While Not cupfile.AtEndOfStream
                         line = cupfile.ReadLine
-                        Oldcup = Oldcup + line
+                        Oldcup = Oldcup + vbCrLf + line
                     Loop
                     Exit Do
                 Else
@@ -147,8 +152,9 @@ Partial Public Class Form1
             End If
         Loop
 
+        cupfile.close()
+        FieldTranslateFiles.close()
         If FixHeader = 1 Or FixHeader = 99 Then
-            FieldTranslateFiles.close()
             Kill(CupPathName + "FormatKey.txt")
             FixHeader = 0
         End If
@@ -204,10 +210,10 @@ Partial Public Class Form1
                     ' "800m," becomes "800.0m," and "2600ft," becomes "2600.0ft,".
                     If InStr(1, FieldLen, ".0") = 0 Then 'not a decimal remove "M"
                         If UCase(Microsoft.VisualBasic.Right(FieldLen, 1)).Contains("M") AndAlso FieldLen <> "" Then
-                            FileArray(xx, FieldLocNum) = Microsoft.VisualBasic.Format(CDec(Microsoft.VisualBasic.Left(FieldLen, Len(FieldLen) - 1)), "0.0") + "m,"
+                            FileArray(xx, FieldLocNum) = Decimal.Parse(Microsoft.VisualBasic.Left(FieldLen, Len(FieldLen) - 1), CultureInfo.InvariantCulture).ToString("0.0", CultureInfo.InvariantCulture) + "m,"
                         End If
                         If UCase(Microsoft.VisualBasic.Right(FieldLen, 2)).Contains("FT") AndAlso FieldLen <> "" Then
-                            FileArray(xx, FieldLocNum) = Microsoft.VisualBasic.Format(CDec(Microsoft.VisualBasic.Left(FieldLen, Len(FieldLen) - 2)), "0.0") + "ft,"
+                            FileArray(xx, FieldLocNum) = Decimal.Parse(Microsoft.VisualBasic.Left(FieldLen, Len(FieldLen) - 2), CultureInfo.InvariantCulture).ToString("0.0", CultureInfo.InvariantCulture) + "ft,"
                         End If
 
                     End If
@@ -232,15 +238,15 @@ Partial Public Class Form1
                             Elevationfile = fso.CreateTextFile(CupPathName + Microsoft.VisualBasic.Left(CupFileName, Len(CupFileName) - 4) & "-ReWritten-Added Elevations.txt", True)
                             Elevationfile.writeline("The following Elevations were added to your file " + CupPathName + CupFileName)
                         End If
-                        ' The lookup always uses source columns 1, 4 and 5 (name, lat, lon),
-                        ' whatever the key maps. The result is read from Elevation, GoogleLat and
+                        ' The lookup uses the source columns that the key maps to name, lat and lon
+                        ' (key lines 1, 4 and 5). The result is read from Elevation, GoogleLat and
                         ' GoogleLong after the call.
-                        Call GetElevationFromGoogle(FileArray(xx, 1), FileArray(xx, 4), FileArray(xx, 5))
+                        Call GetElevationFromGoogle(FileArray(xx, FieldArray(1, 2)), FileArray(xx, FieldArray(4, 2)), FileArray(xx, FieldArray(5, 2)))
                         FileArray(xx, FieldLocNum) = Elevation + ","
                         ElevationArray(ElevationCount) = Elevation
                         ' Mid(name, 2, Len - 3) strips the quotes and comma, so "\"Foo\"," becomes
                         ' Foo.
-                        Elevationfile.writeline(Microsoft.VisualBasic.Mid(FileArray(xx, 1), 2, Microsoft.VisualBasic.Len(FileArray(xx, 1)) - 3) + Chr(9) + Chr(9) + Elevation + Chr(9) + Chr(9) & Math.Round(GoogleLat, 6) & Chr(9) & Math.Round(GoogleLong, 6))
+                        Elevationfile.writeline(Microsoft.VisualBasic.Mid(FileArray(xx, FieldArray(1, 2)), 2, Microsoft.VisualBasic.Len(FileArray(xx, FieldArray(1, 2))) - 3) + Chr(9) + Chr(9) + Elevation + Chr(9) + Chr(9) & Math.Round(GoogleLat, 6).ToString(CultureInfo.InvariantCulture) & Chr(9) & Math.Round(GoogleLong, 6).ToString(CultureInfo.InvariantCulture))
                         ElevationCount = ElevationCount + 1
                     End If
                 End If
@@ -284,6 +290,13 @@ NextField:
             NewRecordCount += 1
             xx += 1
         Loop
+        If Oldcup <> "" Then newcupfile.Writeline(Oldcup)
+
+        ' Closed first, so that the copy and Notepad see every line.
+        newcupfile.close()
+        If ElevationCount > 0 Then
+            Elevationfile.close()
+        End If
 
         ' Both the .csv and the copy with the original extension are left in the folder.
         fso.copyfile(CupPathName & Microsoft.VisualBasic.Left(CupFileName, Microsoft.VisualBasic.Len(CupFileName) - 4) & "-ReWritten.csv", CupPathName & Microsoft.VisualBasic.Left(CupFileName, Microsoft.VisualBasic.Len(CupFileName) - 4) & "-ReWritten" & CupFileExtn)
@@ -307,11 +320,6 @@ NextField:
             ' created at 200. For example, "Club-ReWritten.cup" becomes "Club-ReWritten-Added
             ' Elevations.txt".
             Process.Start("notepad.exe", """" & Microsoft.VisualBasic.Left(CurrentCupFile, Len(CurrentCupFile) - 4) & "-Added Elevations.txt""")
-        End If
-
-        newcupfile.close()
-        If ElevationCount > 0 Then
-            Elevationfile.close()
         End If
 
         CancelButton1.Visible = False

@@ -9,10 +9,11 @@ Partial Public Class Form1
     Sub GetElevationFromGoogle(Waypoint, Lat1, Long1)
         Dim WebElevationRetrieved, XXX1, XXX2, XXX4
         Dim xxx As New WebClient
-        GoogleLat = ConvertSeeYouLatOrLongToDecimalDegrees(Lat1)
-        GoogleLong = ConvertSeeYouLatOrLongToDecimalDegrees(Long1)
+        ' The text has a decimal point, whatever the current culture, and so has the URL.
+        GoogleLat = Decimal.Parse(ConvertSeeYouLatOrLongToDecimalDegrees(Lat1), CultureInfo.InvariantCulture)
+        GoogleLong = Decimal.Parse(ConvertSeeYouLatOrLongToDecimalDegrees(Long1), CultureInfo.InvariantCulture)
         ' %2C is the URL-encoded comma between latitude and longitude.
-        website = GoogleMapsApiSite & "/maps/api/elevation/json?locations=" & GoogleLat & "%2C" & GoogleLong & "&key=" & GoogleAPIKey
+        website = GoogleMapsApiSite & "/maps/api/elevation/json?locations=" & GoogleLat.ToString(CultureInfo.InvariantCulture) & "%2C" & GoogleLong.ToString(CultureInfo.InvariantCulture) & "&key=" & GoogleAPIKey
         Try
             WebElevationRetrieved = xxx.DownloadString(website)
         Catch exx As WebException
@@ -43,9 +44,10 @@ Partial Public Class Form1
         a = WebElevationRetrieved
 
         XXX2 = InStr(XXX1, WebElevationRetrieved, ",")
-        ' Skips the 9 letters of "elevation" plus the next 3 characters and stops before the
-        ' following comma. For example, "elevation" : 123.4567, gives "123.4567".
-        WebElevationRetrieved = Mid(WebElevationRetrieved, XXX1 + 12, XXX2 - XXX1 - 12)
+        ' Skips the 9 letters of "elevation" plus the next 3 characters, stops before the
+        ' following comma and trims any space left. For example, "elevation" : 123.4567, gives
+        ' "123.4567".
+        WebElevationRetrieved = Trim(Mid(WebElevationRetrieved, XXX1 + 12, XXX2 - XXX1 - 12))
         XXX4 = InStr(1, WebElevationRetrieved, ".")
         If XXX4 > 0 Then
             ' Keeps two decimals by cutting, not rounding, so "123.4567" becomes "123.45m". A
@@ -136,12 +138,12 @@ Partial Public Class Form1
 
         End If
         ' Minutes start two characters before the decimal point and are rounded to whole minutes,
-        ' padded to two digits. Decimal rounding goes to even, so 30.5 gives "30" and 30.7 gives
-        ' "31".
-        Deg_Lat4 = Strings.Right("0" & Math.Round(CDec(Mid(Deg_Lat2, LatorLong_A - 2, 50)), 0), 2)
+        ' padded to two digits. Rounding goes to even, so 30.5 gives "30" and 30.7 gives "31".
+        ' Val reads the point as the decimal point, whatever the current culture.
+        Deg_Lat4 = Strings.Right("0" & Math.Round(CDec(Val(Mid(Deg_Lat2, LatorLong_A - 2, 50))), 0), 2)
         ImageLatLong = DegreeString & Deg_Lat4 & NorS_OrEorW
         ' For example, degrees 51 with minutes 30.500 gives 51 + 30.5/60 = 51.5083...
-        Dim Minutes As Object = CDec(Mid(Deg_Lat2, LatorLong_A - 2, 50)) / 60
+        Dim Minutes As Object = CDec(Val(Mid(Deg_Lat2, LatorLong_A - 2, 50))) / 60
         Dim DecimalDegrees As Object = Deg_Lat3 + Minutes
         If NorS_OrEorW = "S" Or NorS_OrEorW = "W" Then
             DecimalDegrees = DecimalDegrees * (-1)

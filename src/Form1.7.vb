@@ -20,9 +20,9 @@ Partial Public Class Form1
         ImageFolderLocation2 = TextFilePath & "Protected Images\"
         ImageFolderLocation3 = TextFilePath & "Downloaded Google Images\"
 
-        ' ReDim discards earlier rows. Rows are waypoint lines (n) and columns are output fields
-        ' (p).
-        ReDim OriginalData(5000, 20)
+        ' ReDim discards earlier rows. Rows are waypoint lines (n), one for each line of the file
+        ' read below and one empty row after them, and columns are output fields (p).
+        ReDim OriginalData(Math.Max(5000, File.ReadAllLines(If(FinishedUnpacking = 1, TextFilePath & Mid(CurrentCupFile, InStrRev(CurrentCupFile, "\") + 1, 500), CurrentCupFile)).Length + 1), 20)
 
         t = 0
         n = 0
@@ -293,7 +293,10 @@ Partial Public Class Form1
                     MyFile2.writeline(a)
                     OriginalData(n, 1) = a
                 Else
-                    AirportProcessing.Text = "Processing Turnpoint " & Strings.Left(a, InStr(1, a, ",") - 1)
+                    ' A line without a comma, such as a blank one, holds no waypoint: it is skipped
+                    ' and n stays on its row. Only a task marker goes on.
+                    If InStr(1, a, ",") = 0 And InStr(1, a, "Related Tasks") = 0 Then Continue While
+                    AirportProcessing.Text = "Processing Turnpoint " & Split(a, ",")(0)
                     AirportProcessing.Update()
                     ' t counts input columns and p counts output columns (1 to 15). They drift
                     ' apart when the source lacks columns, and p is re-aligned at freq, desc,
@@ -358,10 +361,10 @@ Partial Public Class Form1
 
                                 If InStr(1, b, ".0") = 0 Then
                                     If UCase(Strings.Right(b, 1)).Contains("M") And Not (b = "") Then
-                                        b = Format(CDec(Strings.Left(b, Len(b) - 1)), "0.0") & "m"
+                                        b = Decimal.Parse(Strings.Left(b, Len(b) - 1), CultureInfo.InvariantCulture).ToString("0.0", CultureInfo.InvariantCulture) & "m"
                                     End If
-                                    If UCase(Strings.Right(b, 1)).Contains("FT") And Not (b = "") Then
-                                        b = Format(CDec(Strings.Left(b, Len(b) - 1)), "0.0") & "ft"
+                                    If UCase(Strings.Right(b, 2)).Contains("FT") And Not (b = "") Then
+                                        b = Decimal.Parse(Strings.Left(b, Len(b) - 2), CultureInfo.InvariantCulture).ToString("0.0", CultureInfo.InvariantCulture) & "ft"
                                     End If
                                 End If
                             ElseIf t = FreqNum - 1 And p = 10 Then
@@ -384,7 +387,7 @@ Partial Public Class Form1
                                     If Strings.Left(b, 1).Contains(MyChar) Then
                                         b = Mid(b, 2, Len(b) - 2)
                                     End If
-                                    b = Format(CDec(b), "0.000")
+                                    b = Decimal.Parse(b, CultureInfo.InvariantCulture).ToString("0.000", CultureInfo.InvariantCulture)
                                     b = MyChar & b & MyChar
                                     ' Pins freq to output column 11 even if the source has no
                                     ' rwwidth column, where p would otherwise still be 10.
