@@ -94,17 +94,17 @@ Module Driver
     End Sub
 
     ''' <summary>
-    ''' Alps.cup, of three waypoints and a task, made into Alps Updated.cupx by Create CupX File; its path. With a box
-    ''' (Lat1, Long1, Lat2, Long2), the boundaries are typed in and ticked first, and the file is named after the box;
-    ''' the tests' box keeps Alpha and Bravo.
+    ''' Alps.cup, of three waypoints, a blank line and a task (its line taskLines times), made into Alps Updated.cupx
+    ''' by Create CupX File; its path. With a box (Lat1, Long1, Lat2, Long2), the boundaries are typed in and ticked
+    ''' first, and the file is named after the box; the tests' box keeps Alpha and Bravo.
     ''' </summary>
-    Function CreateCupX(home As String, Optional box As String() = Nothing) As String
+    Function CreateCupX(home As String, Optional box As String() = Nothing, Optional taskLines As Integer = 1) As String
         Dim cup = Path.Combine(home, "Alps.cup")
         File.WriteAllLines(cup, {Header,
             """Alpha Field"",""ALPHA"",DE,4735.100N,01020.250E,820.0m,2,090,800.0m,20.0m,""123.500"",""Grass strip"",,,",
             """Bravo Hill"",""BRAVO"",DE,4755.100N,01020.250E,980.0m,3,,,,"""",""Hill top"",,,",
-            """Charlie"",""CHARL"",AT,4712.300N,01105.700E,1200.0m,1,,,,,,,,",
-            "-----Related Tasks-----", """Alps Task"",""???"",""ALPHA"",""BRAVO"",""ALPHA"""})
+            """Charlie"",""CHARL"",AT,4712.300N,01105.700E,1200.0m,1,,,,,,,,", "",
+            "-----Related Tasks-----"}.Concat(Enumerable.Repeat("""Alps Task"",""???"",""ALPHA"",""BRAVO"",""ALPHA""", taskLines)))
         WriteIni(home, cup)
         Using form = StartForm()
             If box IsNot Nothing Then
@@ -127,6 +127,17 @@ Module Driver
         Dim split = Enumerable.Range(0, bytes.Length - 4).First(Function(i) bytes(i) = &H50 AndAlso bytes(i + 1) = &H4B AndAlso bytes(i + 2) = 5 AndAlso bytes(i + 3) = 6) + 22
         Return {New ZipArchive(New MemoryStream(bytes, 0, split)), New ZipArchive(New MemoryStream(bytes, split, bytes.Length - split))}
     End Function
+
+    ''' <summary>Runs the steps in a culture whose decimal separator is a comma.</summary>
+    Sub WithDecimalComma(steps As Action)
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            steps()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 
     ''' <summary>The text the result panel shows.</summary>
     Function Result(form As Form1) As String

@@ -1,10 +1,12 @@
 Public Class GoogleMapsTests
 
     <Fact>
-    Public Sub CreateCupXDownloadsTwoZoomsForEachWaypointAndTheOverviewMap()
+    Public Sub CreateCupXDownloadsTwoZoomsForEachWaypointAndTheOverviewMap_InADecimalCommaCulture()
         Dim home = NewHome()
-        Dim cupx = CreateCupX(home)
+        Dim cupx As String = Nothing
+        WithDecimalComma(Sub() cupx = CreateCupX(home))
         Dim rows = File.ReadAllLines(Path.Combine(home, "Alps Updated.cup")).Skip(1).Take(3).ToList()
+        Assert.Contains(",""123.500"",", rows(0))
         Dim pics = rows.Select(Function(r) r.Substring(r.LastIndexOf(",") + 1).Trim(""""c).Split(";"c)).ToList()
         Assert.Equal({"4735N01020E-Alpha Field-Z14.jpg", "4735N01020E-Alpha Field-Z13.jpg"}, pics(0))
         Assert.All(pics, Sub(p) Assert.Equal(2, p.Length))
@@ -31,6 +33,19 @@ Public Class GoogleMapsTests
     End Sub
 
     <Fact>
+    Public Sub CreateCupXOfMoreThan5000Lines_ThenWithNoImagesForEachWaypoint()
+        Dim home = NewHome()
+        CreateCupX(home, taskLines:=5000)
+        Assert.Equal(5000, File.ReadAllLines(Path.Combine(home, "points.cup")).Count(Function(l) l.StartsWith("""Alps Task""")))
+        Using form = StartForm()
+            Control(form, "ImageNum").Text = "0"
+            Click(form, "CreateCupBtn")
+            Assert.Contains("0 NEW GOOGLE IMAGES", Result(form))
+        End Using
+        Assert.All(File.ReadAllLines(Path.Combine(home, "Alps Updated.cup")).Skip(1).Take(3), Sub(row) Assert.EndsWith(",""""", row))
+    End Sub
+
+    <Fact>
     Public Sub ASecondCreateInOneSessionDownloadsFreshImages()
         Dim home = NewHome()
         CreateCupX(home)
@@ -44,19 +59,23 @@ Public Class GoogleMapsTests
     End Sub
 
     <Fact>
-    Public Sub FormatFixFillsAnEmptyElevationAndListsIt()
+    Public Sub FormatFixFillsAnEmptyElevationAndListsIt_InADecimalCommaCulture()
         Dim home = NewHome()
         Dim cup = Path.Combine(home, "Club.cup")
         File.WriteAllLines(cup, {Header, """Echo Field"",""ECHO"",DE,4735.100N,01020.250E,,2,090,800m,,""123.500"",""Grass"",,,"})
         WriteIni(home, cup, elevation:=True)
-        Using form = StartForm()
-            ClickAndChoose(form, "FixLxcCup", cup)
-            Click(form, "OkButton4")
-            Assert.Empty(MessageBoxTexts)
-            Assert.Contains("1 Elevations have been added", Result(form))
-        End Using
+        WithDecimalComma(Sub()
+                             Using form = StartForm()
+                                 ClickAndChoose(form, "FixLxcCup", cup)
+                                 Click(form, "OkButton4")
+                                 Assert.Empty(MessageBoxTexts)
+                                 Assert.Contains("1 Elevations have been added", Result(form))
+                             End Using
+                         End Sub)
         Dim row = File.ReadAllLines(Path.Combine(home, "Club-ReWritten.CUP"))(1).Split(","c)
-        Assert.Matches("^\d+\.\d\dm$", row(5))
+        ' The stand-in's elevation for 47.585, 10.3375, which the URL must hold with decimal points.
+        Assert.Equal("1236.09m", row(5))
+        Assert.Equal("800.0m", row(8))
         Assert.Contains("Echo Field" & vbTab & vbTab & row(5) & vbTab & vbTab & "47.585" & vbTab & "10.3375", File.ReadAllText(Path.Combine(home, "Club-ReWritten-Added Elevations.txt")))
     End Sub
 End Class
