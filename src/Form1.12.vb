@@ -88,7 +88,7 @@ Partial Public Class Form1
                     Oldcup = line
                     Do While Not cupfile.AtEndOfStream
                         line = cupfile.ReadLine
-                        Oldcup = Oldcup + vbCrLf + line
+                        Oldcup = Oldcup + Environment.NewLine + line
                     Loop
                     Exit Do
                 Else
