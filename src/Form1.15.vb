@@ -1,5 +1,4 @@
 Imports System.Net.Http
-Imports CupX_Tools.IgdbClient
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
