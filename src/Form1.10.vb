@@ -101,7 +101,7 @@ Partial Public Class Form1
         End If
 
     End Sub
-    Private Sub OKButton3_Click_1(sender As Object, e As EventArgs) Handles OKButton3.Click
+    Private Sub OKButton3_Click(sender As Object, e As EventArgs) Handles OKButton3.Click
 
         ' Everything after Then on this line, colons included, belongs to the If. Only a key of
         ' exactly 39 characters is stored and saved with WriteVariables. Any other length leaves
@@ -177,7 +177,7 @@ Partial Public Class Form1
         InstructionsCheck = 0
     End Sub
 
-    Private Sub FixCupLxc_Click(sender As Object, e As EventArgs) Handles FixLxcCup.Click
+    Private Sub FixLxcCup_Click(sender As Object, e As EventArgs) Handles FixLxcCup.Click
         Dim FirstLine
         Dim FinalData(5000, 16)
         Dim JBWayPointData(5000, 16)

@@ -405,7 +405,7 @@ doitagain:
 
     End Sub
 
-    Private Sub Button4_Click_1(sender As Object, e As EventArgs) Handles Button4.Click
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
 
         ' The key is stored only when it is exactly 39 characters, but APICheck runs either
         ' way.

@@ -10,7 +10,7 @@ Partial Public Class Form1
     ''' Selecting a file is refused until an API key is shown and GoogleAPIKey is at least 30
     ''' characters long. APICheck runs instead.
     ''' </summary>
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles SelectCupBtn.Click 'Select Cup File Button
+    Private Sub SelectCupBtn_Click(sender As Object, e As EventArgs) Handles SelectCupBtn.Click 'Select Cup File Button
 
 
         If APILabel.Text = "" Or Len(GoogleAPIKey) < 30 Then
@@ -37,7 +37,7 @@ Partial Public Class Form1
         If SelectingFile = 1 Then CheckImagesUsed()
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles CreateCupBtn.Click 'Create Button
+    Private Sub CreateCupBtn_Click(sender As Object, e As EventArgs) Handles CreateCupBtn.Click 'Create Button
         Dim r As Object = Nothing
         If APILabel.Text = "" Or Len(GoogleAPIKey) < 30 Then
             APICheck()
@@ -123,7 +123,7 @@ Partial Public Class Form1
     ''' "45N". Any other third character clears the box. The first two characters are kept
     ''' unchecked.
     ''' </summary>
-    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBoxLat1.TextChanged
+    Private Sub TextBoxLat1_TextChanged(sender As Object, e As EventArgs) Handles TextBoxLat1.TextChanged
         If Len(TextBoxLat1.Text) = 3 Then
             a = UCase(Strings.Right(TextBoxLat1.Text, 1))
             If Not a.Contains("S") And Not a.Contains("N") Then
@@ -138,7 +138,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub TextBox2_TextChanged(sender As Object, e As EventArgs) Handles TextBoxLat2.TextChanged
+    Private Sub TextBoxLat2_TextChanged(sender As Object, e As EventArgs) Handles TextBoxLat2.TextChanged
         If Len(TextBoxLat2.Text) = 3 Then
             a = UCase(Strings.Right(TextBoxLat2.Text, 1))
             If Not a.Contains("S") And Not a.Contains("N") Then
@@ -200,11 +200,11 @@ Partial Public Class Form1
 
 #Region "Save Ini File"
 
-    Private Sub Button3_Click_1(sender As Object, e As EventArgs) Handles SaveIniBtn.Click
+    Private Sub SaveIniBtn_Click(sender As Object, e As EventArgs) Handles SaveIniBtn.Click
         If APILabel.Text IsNot Nothing Then WriteVariables()
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles RestoreButton.Click 'Resets To Default Values
+    Private Sub RestoreButton_Click(sender As Object, e As EventArgs) Handles RestoreButton.Click 'Resets To Default Values
 
         SetVariables()
         ProgressBar1.Value = 0

@@ -24,7 +24,7 @@ Partial Class Form1
     Private LastCupXFile As Object
     Private ChangingCupFiles As Object
 
-    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles SelectUnzipBtn.Click
+    Private Sub SelectUnzipBtn_Click(sender As Object, e As EventArgs) Handles SelectUnzipBtn.Click
         ' Work starts only when the key field is not empty and the key is at least 30
         ' characters long; otherwise APICheck runs instead.
         If APILabel.Text Is "" Or Len(GoogleAPIKey) < 30 Then
@@ -79,7 +79,7 @@ Partial Class Form1
         End If
     End Sub
 
-    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles RezipBtn.Click
+    Private Sub RezipBtn_Click(sender As Object, e As EventArgs) Handles RezipBtn.Click
         If APILabel.Text Is "" Or Len(GoogleAPIKey) < 30 Then
             APICheck()
             Exit Sub
@@ -95,7 +95,7 @@ Partial Class Form1
         End If
     End Sub
 
-    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles ReZipB1.Click
+    Private Sub ReZipB1_Click(sender As Object, e As EventArgs) Handles ReZipB1.Click
     End Sub
 
     ''' <summary>
@@ -223,7 +223,7 @@ Partial Class Form1
         SetVariables()
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles UnzipBtn.Click
+    Private Sub UnzipBtn_Click(sender As Object, e As EventArgs) Handles UnzipBtn.Click
         If APILabel.Text Is "" Or Len(GoogleAPIKey) < 30 Then
             APICheck()
             Exit Sub
@@ -290,7 +290,7 @@ Partial Class Form1
     ''' <summary>
     ''' Close raises the form's closing events first, and End then terminates the application.
     ''' </summary>
-    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles ExitBtn.Click
+    Private Sub ExitBtn_Click(sender As Object, e As EventArgs) Handles ExitBtn.Click
         Close()
         End
     End Sub

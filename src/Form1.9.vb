@@ -322,7 +322,7 @@ Partial Public Class Form1
 
 #Region "                                         Help Buttons"
 
-    Private Sub Button1_Click_2(sender As Object, e As EventArgs) Handles HelpButton1.Click
+    Private Sub HelpButton1_Click(sender As Object, e As EventArgs) Handles HelpButton1.Click
 
         JBExternalProcess = My.Application.Info.DirectoryPath & "\Resources\Help for CupX Tools.html"
         RunExternalProcess(JBExternalProcess)
@@ -356,14 +356,14 @@ Partial Public Class Form1
 
 #Region "                      OK, Cancel Buttons"
 
-    Private Sub OkButton_Click_1(sender As Object, e As EventArgs) Handles OkButton.Click, Button1.Click
+    Private Sub OkButton_Click(sender As Object, e As EventArgs) Handles OkButton.Click, Button1.Click
         MakeAllInvisible()
 
         ProgressBar1.Value = 0
         HelpButton1.Select()
     End Sub
 
-    Private Sub CancelButton1_Click_1(sender As Object, e As EventArgs) Handles CancelButton1.Click, Button3.Click
+    Private Sub CancelButton1_Click(sender As Object, e As EventArgs) Handles CancelButton1.Click, Button3.Click
 
         UnzipBtn.Text = "Choose CupX File Name First"
         CupXFileLabel.Text = ""
