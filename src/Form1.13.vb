@@ -7,15 +7,15 @@ Partial Public Class Form1
     Private ReadOnly n3
 
     Sub GetElevationFromGoogle(Waypoint, Lat1, Long1)
-        Dim WebElevationRetrieved, XXX1, XXX2, XXX4
-        Dim xxx As New WebClient
+        Dim WebElevationRetrieved, ElevationPos, CommaPos, PointPos
+        Dim ElevationClient As New WebClient
         ' The text has a decimal point, whatever the current culture, and so has the URL.
         GoogleLat = Decimal.Parse(ConvertSeeYouLatOrLongToDecimalDegrees(Lat1), CultureInfo.InvariantCulture)
         GoogleLong = Decimal.Parse(ConvertSeeYouLatOrLongToDecimalDegrees(Long1), CultureInfo.InvariantCulture)
         ' %2C is the URL-encoded comma between latitude and longitude.
         website = GoogleMapsApiSite & "/maps/api/elevation/json?locations=" & GoogleLat.ToString(CultureInfo.InvariantCulture) & "%2C" & GoogleLong.ToString(CultureInfo.InvariantCulture) & "&key=" & GoogleAPIKey
         Try
-            WebElevationRetrieved = xxx.DownloadString(website)
+            WebElevationRetrieved = ElevationClient.DownloadString(website)
         Catch exx As WebException
             MsgBox("The Following Error Message from Google Elevation API has been written to the file" & vbCrLf & IniPath & "\Google Elevation API Error Message.txt" & vbCrLf & vbCrLf & "Please email the file or a screenshot of this message to Alex Example at support@example.com so he can see what the error is in the data string." & vbCrLf & vbCrLf & Waypoint & vbCrLf & Lat1 & " " & Long1 & " " & GoogleLat & " " & GoogleLong & vbCrLf & vbCrLf & exx.Message & vbCrLf & vbCrLf & website)
             ' CreateText replaces any earlier error file, so only the latest failure is kept.
@@ -31,8 +31,8 @@ Partial Public Class Form1
 
         ' InStr is 1-based and returns 0 when the text is absent, so any reply without "elevation"
         ' aborts.
-        XXX1 = InStr(1, WebElevationRetrieved, "elevation")
-        If XXX1 = 0 Then
+        ElevationPos = InStr(1, WebElevationRetrieved, "elevation")
+        If ElevationPos = 0 Then
             MsgBox("Sorry, there is no ELEVATION data for the " & Waypoint & ". This error was FATAL to the process - so the program has to abort now." & vbCrLf & vbCrLf & "Please follow the instructions in the following message.")
             MsgBox("The Following Error Message from Google Elevation API has been written to the file" & vbCrLf & IniPath & "\Google Elevation API Error Message.txt" & vbCrLf & vbCrLf & "Please email the file or a screenshot of this message to Alex Example at support@example.com so he can see what the error is in the data string." & vbCrLf & vbCrLf & Waypoint & vbCrLf & Lat1 & " " & Long1 & " " & GoogleLat & " " & GoogleLong & vbCrLf & vbCrLf & website)
             MyFile = File.CreateText(IniPath & "\Google Elevation API Error Message.txt")
@@ -43,16 +43,16 @@ Partial Public Class Form1
         End If
         a = WebElevationRetrieved
 
-        XXX2 = InStr(XXX1, WebElevationRetrieved, ",")
+        CommaPos = InStr(ElevationPos, WebElevationRetrieved, ",")
         ' Skips the 9 letters of "elevation" plus the next 3 characters, stops before the
         ' following comma and trims any space left. For example, "elevation" : 123.4567, gives
         ' "123.4567".
-        WebElevationRetrieved = Trim(Mid(WebElevationRetrieved, XXX1 + 12, XXX2 - XXX1 - 12))
-        XXX4 = InStr(1, WebElevationRetrieved, ".")
-        If XXX4 > 0 Then
+        WebElevationRetrieved = Trim(Mid(WebElevationRetrieved, ElevationPos + 12, CommaPos - ElevationPos - 12))
+        PointPos = InStr(1, WebElevationRetrieved, ".")
+        If PointPos > 0 Then
             ' Keeps two decimals by cutting, not rounding, so "123.4567" becomes "123.45m". A
             ' whole number such as "123" becomes "123.00m".
-            Elevation = Strings.Left(WebElevationRetrieved, XXX4 + 2) & "m"
+            Elevation = Strings.Left(WebElevationRetrieved, PointPos + 2) & "m"
         Else
             Elevation = WebElevationRetrieved & ".00m"
         End If

@@ -29,8 +29,8 @@ Partial Public Class Form1
     Dim LongPos As Object
     Dim ImageFolderLocation As Object
     Dim ImageName As Object
-    Dim WPName, StyleType, StyleNum, a1, a4, ImageLat, ImageLong, ImageLatLong, SearchLat, SearchLong, t4, website, t1, t2 As Object
-    Dim aaaa, n1, n2, NumberOfImages, ImageFolderLocation2, CheckForDeletion, FileKey As Object
+    Dim WPName, StyleType, StyleNum, a1, a4, ImageLat, ImageLong, ImageLatLong, SearchLat, SearchLong, PicsList, website, ImageCount, ImageZoom As Object
+    Dim SlashPos, n1, n2, NumberOfImages, ImageFolderLocation2, CheckForDeletion, FileKey As Object
     Public TempTime As Object
 
     Sub GetGoogleMapsImages()
@@ -116,16 +116,16 @@ Partial Public Class Form1
             ImageLong = ImageLatLong
             c = "&markers=color:red|label:" & StyleType & "|" & SearchLat & " " & SearchLong & "&sensor = False"
             t = 1
-            t1 = NumberOfImages
-            t2 = ZoomLevel + ZoomStep - 1 + t1 - 1
-            t4 = ""
+            ImageCount = NumberOfImages
+            ImageZoom = ZoomLevel + ZoomStep - 1 + ImageCount - 1
+            PicsList = ""
             CheckForDeletion = OriginalData(n, 15)
             If CheckForDeletion <> "" Then
                 CheckForDeletion = Mid(CheckForDeletion, 2, Len(CheckForDeletion) - 2)
             End If
 
             PreserveImage = 0
-            Do While t < t1 + 1
+            Do While t < ImageCount + 1
 
                 FileKey = ".jpg"
                 b = ""
@@ -187,12 +187,12 @@ Partial Public Class Form1
                     a = ""
                 End If
 
-                website = GoogleMapsApiSite & "/maps/api/staticmap?maptype=satellite&center=" & SearchLat & "," & SearchLong & "&zoom=" & t2 & "&size=480x360&format=jpg" & c & "&key=" & GoogleAPIKey
+                website = GoogleMapsApiSite & "/maps/api/staticmap?maptype=satellite&center=" & SearchLat & "," & SearchLong & "&zoom=" & ImageZoom & "&size=480x360&format=jpg" & c & "&key=" & GoogleAPIKey
 
                 MyFile.writeline(WPName & "-" & website)
-                strHDLocation = ImageFolderLocation & ImageLat & ImageLong & "-" & Trim(WPName) & "-Z" & t2 & ".jpg"
-                aaaa = InStr(1, strHDLocation, "/")
-                If aaaa > 0 Then strHDLocation = Strings.Left(strHDLocation, aaaa - 1) & "_" & Trim(Mid(strHDLocation, aaaa + 1, 250))
+                strHDLocation = ImageFolderLocation & ImageLat & ImageLong & "-" & Trim(WPName) & "-Z" & ImageZoom & ".jpg"
+                SlashPos = InStr(1, strHDLocation, "/")
+                If SlashPos > 0 Then strHDLocation = Strings.Left(strHDLocation, SlashPos - 1) & "_" & Trim(Mid(strHDLocation, SlashPos + 1, 250))
 
                 NumDownloadedImages += 1
 
@@ -213,13 +213,13 @@ Partial Public Class Form1
 
 Done6:
                 If a IsNot "" Then
-                    t4 &= a & ";"
+                    PicsList &= a & ";"
                 Else
-                    aaaa = InStr(1, WPName, "/")
-                    If aaaa > 0 Then
-                        t4 &= ImageLat & ImageLong & "-" & Trim(Strings.Left(WPName, aaaa - 1) & "_" & Mid(WPName, aaaa + 1, 250)) & "-Z" & t2 & FileKey & ";"
+                    SlashPos = InStr(1, WPName, "/")
+                    If SlashPos > 0 Then
+                        PicsList &= ImageLat & ImageLong & "-" & Trim(Strings.Left(WPName, SlashPos - 1) & "_" & Mid(WPName, SlashPos + 1, 250)) & "-Z" & ImageZoom & FileKey & ";"
                     Else
-                        t4 &= ImageLat & ImageLong & "-" & Trim(WPName) & "-Z" & t2 & FileKey & ";"
+                        PicsList &= ImageLat & ImageLong & "-" & Trim(WPName) & "-Z" & ImageZoom & FileKey & ";"
                     End If
                 End If
 
@@ -229,14 +229,14 @@ Done6:
 
                 If IsGoogleImage = 4 Or a = "" Then
                     t += 1
-                    t2 -= ZoomStep
+                    ImageZoom -= ZoomStep
                 Else
                     CustomImage += 1
                 End If 'Handling Custom Images
 
             Loop
 
-            OriginalData(n, 15) = """" & Strings.Left(t4, Math.Max(Len(t4) - 1, 0)) & """"
+            OriginalData(n, 15) = """" & Strings.Left(PicsList, Math.Max(Len(PicsList) - 1, 0)) & """"
 
             GoTo Done
 

@@ -92,15 +92,15 @@ Partial Public Class Form1
 
         Dim fileBytes As Byte() = My.Computer.FileSystem.ReadAllBytes(MyFile)
 
-        x0 = SimpleBoyerMooreSearch(fileBytes, headerToFind2, 1)
-        x1 = SimpleBoyerMooreSearch(fileBytes, headerToFind, 1)
-        ' Starting at x1 makes this find the first headerToFind2 after the first headerToFind, so
+        PicsZipStart = SimpleBoyerMooreSearch(fileBytes, headerToFind2, 1)
+        EndRecordStart = SimpleBoyerMooreSearch(fileBytes, headerToFind, 1)
+        ' Starting at EndRecordStart makes this find the first headerToFind2 after the first headerToFind, so
         ' the split point lies past the picture archive's end rather than at its start.
-        x2 = SimpleBoyerMooreSearch(fileBytes, headerToFind2, x1)
+        CupZipStart = SimpleBoyerMooreSearch(fileBytes, headerToFind2, EndRecordStart)
 
-        CD = Math.Ceiling(x0)
+        CD = Math.Ceiling(PicsZipStart)
 
-        CD3 = Math.Ceiling(x2)
+        CD3 = Math.Ceiling(CupZipStart)
         CD4 = fileBytes.Length - CD3
 
         If IO.File.Exists(TextFilePath & CupXName & " CupX Header.txt") Then
@@ -108,7 +108,7 @@ Partial Public Class Form1
         End If
 
         ' A header file is written only when bytes come before the first headerToFind2.
-        If x0 > 1 Then
+        If PicsZipStart > 1 Then
             ReDim dataGotten0(CD - 1)
             Array.Copy(fileBytes, dataGotten0, CD)
             MyFile6 = TextFilePath & CupXName & " CupX Header.txt"
@@ -235,32 +235,32 @@ Partial Public Class Form1
             SearchLong = (MaxLong + MinLong) / 2
 
             If MinLat > MaxLat Then
-                l5 = Math.Abs(MinLat - MaxLat)
+                LatSpan = Math.Abs(MinLat - MaxLat)
             Else
-                l5 = Math.Abs(MaxLat - MinLat)
+                LatSpan = Math.Abs(MaxLat - MinLat)
             End If
 
             If MinLong > MaxLong Then
-                l6 = Math.Abs(MinLong - MaxLong)
+                LongSpan = Math.Abs(MinLong - MaxLong)
             Else
-                l6 = Math.Abs(MaxLong - MinLong)
+                LongSpan = Math.Abs(MaxLong - MinLong)
             End If
 
 
             ' Each later test overrides the earlier one, so the widest span decides. A 30-degree
             ' span gives zoom 4.
-            Zoom2 = 6
-            If l5 > 10 Or l6 > 10 Then
-                Zoom2 = 5
+            MapZoom = 6
+            If LatSpan > 10 Or LongSpan > 10 Then
+                MapZoom = 5
             End If
-            If l5 > 25 Or l6 > 25 Then
-                Zoom2 = 4
+            If LatSpan > 25 Or LongSpan > 25 Then
+                MapZoom = 4
             End If
-            If l5 > 50 Or l6 > 50 Then
-                Zoom2 = 3
+            If LatSpan > 50 Or LongSpan > 50 Then
+                MapZoom = 3
             End If
-            If l5 > 70 Or l6 > 70 Then
-                Zoom2 = 2
+            If LatSpan > 70 Or LongSpan > 70 Then
+                MapZoom = 2
             End If
 
 
@@ -290,7 +290,7 @@ Partial Public Class Form1
             If SearchLat <> 0 And APILabel.Text IsNot "" Then
                 b = "&markers=color:red|label:" & StyleType & "|" & SearchLat & " " & SearchLong & "&sensor = False"
                 website = GoogleMapsApiSite & "/maps/api/staticmap?maptype=satellite" &
-                          "&center=" & SearchLat & "," & SearchLong & "&zoom=" & Zoom2 & "&size=360x360&format=jpg" & b & "&key=" & GoogleAPIKey
+                          "&center=" & SearchLat & "," & SearchLong & "&zoom=" & MapZoom & "&size=360x360&format=jpg" & b & "&key=" & GoogleAPIKey
                 GettingGoogleImage(website)
 
                 If response.IsSuccessStatusCode Then

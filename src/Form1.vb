@@ -86,9 +86,9 @@ Partial Public Class Form1
     ReadOnly CancelButton1Result As String
     Dim OKButtonResult As String
     ReadOnly index
-    Dim x0
-    Dim x1
-    Dim x2
+    Dim PicsZipStart
+    Dim EndRecordStart
+    Dim CupZipStart
     Dim xCupXHeader
     Dim LastCupPath
 
@@ -145,9 +145,9 @@ Partial Public Class Form1
     Dim MySearch1
     Dim MySearch2
     Dim CupXNameTemp
-    Dim l5
-    Dim l6
-    Dim Zoom2
+    Dim LatSpan
+    Dim LongSpan
+    Dim MapZoom
     ReadOnly strCupFile
     Dim FilePath3
     Dim strCupxFile
