@@ -178,12 +178,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub FixLxcCup_Click(sender As Object, e As EventArgs) Handles FixLxcCup.Click
-        Dim FirstLine
-        Dim FinalData(5000, 16)
-        Dim JBWayPointData(5000, 16)
-        Dim ColNames(15, 2)
-        Dim NoPicColNames(20)
-
         ' FileSystemObject is late-bound through COM and is used by CheckFileHeader to read the
         ' file.
         fso = CreateObject("Scripting.FileSystemObject")

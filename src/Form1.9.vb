@@ -224,7 +224,6 @@ Partial Public Class Form1
 
 
     Private Sub GetLatLongCoord(MinLat, MaxLat, MinLong, MaxLong)
-        Dim Client As New WebClient
 
         ' A MinLat of exactly 0 skips the map entirely.
         If Not MinLat = 0 Then
@@ -312,7 +311,6 @@ Partial Public Class Form1
 
             End If
         End If
-        Client.Dispose()
 
     End Sub
 
