@@ -317,7 +317,7 @@ NextField:
 
         If ElevationCount > 0 Then
             ' Removing the four-character extension from CurrentCupFile gives the same name
-            ' created at 200. For example, "Club-ReWritten.cup" becomes "Club-ReWritten-Added
+            ' created above. For example, "Club-ReWritten.cup" becomes "Club-ReWritten-Added
             ' Elevations.txt".
             Process.Start("notepad.exe", """" & Microsoft.VisualBasic.Left(CurrentCupFile, Len(CurrentCupFile) - 4) & "-Added Elevations.txt""")
         End If

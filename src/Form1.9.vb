@@ -192,7 +192,7 @@ Partial Public Class Form1
 #End Region
 
 
-#Region "                              ZipFiles to make Cup file.  Not using right now."
+#Region "                              ZipFiles to make CupX file."
 
     Private Sub ZipFiles(strCupxFile, strPicsZip, strCupZip)
 
@@ -336,8 +336,8 @@ Partial Public Class Form1
         'This routine is a bypass of use of the shell command 
         Dim MyProcess = New Process
         MyProcess.StartInfo.FileName = JBExternalProcess
-        ' Shell execution opens the HTML page with its associated program. Without it, .NET 8
-        ' tries to run the file as an executable.
+        ' Shell execution opens the HTML page with its associated program. Without it, the file
+        ' would be run as an executable.
         MyProcess.StartInfo.UseShellExecute = True
         MyProcess.Start()
     End Sub
