@@ -49,7 +49,7 @@ Partial Public Class Form1
     ''' Writes FormatKey.txt into the CUP folder, listing the 15 expected fields with their
     ''' positions.
     ''' </summary>
-    Sub FixCupLxcFileFormatWork()
+    Sub WriteFormatKey()
         ' Only values above 1 other than 99 stop at an existing key file. 0, 1 and 99 always
         ' rewrite it.
         If fso.fileexists(CupPathName & "FormatKey.txt") And FixHeader > 1 And Not FixHeader = 99 Then
@@ -127,10 +127,10 @@ Partial Public Class Form1
         ' Values 1, 99 and 0 go on without asking the user to edit the key. Every other value
         ' shows the prompt below.
         If FixHeader = 1 Or FixHeader = 99 Then
-            FixCupLxcFileFormatWork2()
+            RewriteCupLxcFile()
             Exit Sub
         End If
-        If FixHeader = 0 Then FixCupLxcFileFormatWork2() : Exit Sub
+        If FixHeader = 0 Then RewriteCupLxcFile() : Exit Sub
         ResultText = "The required Format.txt file has been created for you. Click the OK Button to open it for editing as required. Save and Close the file afterwards to continued the process" & vbNewLine _
             & vbNewLine _
             & "or Click Cancel to Abort now...." & vbNewLine _

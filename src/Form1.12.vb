@@ -6,7 +6,7 @@ Partial Public Class Form1
     ''' pick the source column for each output field, and saves it as "-ReWritten" copies. Every
     ''' Left(name, Len - 4) assumes a four-character extension such as ".cup".
     ''' </summary>
-    Sub FixCupLxcFileFormatWork2()
+    Sub RewriteCupLxcFile()
         ' One row for each line of the source file.
         Dim LineCount = IO.File.ReadAllLines(CupPathName & CupFileName).Length
         Dim NewOutArray(LineCount, 16), FileArray(LineCount, 16)

@@ -74,13 +74,13 @@ Partial Public Class Form1
     Private Sub OkButton4_Click(sender As Object, e As EventArgs) Handles OkButton4.Click
         MakeAllInvisible()
 
-        FixCupLxcFileFormatWork()
+        WriteFormatKey()
     End Sub
 
     Private Sub OkButton5_Click(sender As Object, e As EventArgs) Handles OkButton5.Click
         MakeAllInvisible()
 
-        FixCupLxcFileFormatWork2()
+        RewriteCupLxcFile()
 
     End Sub
 
@@ -89,7 +89,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub OkButton6_Click(sender As Object, e As EventArgs) Handles OKButton6.Click
         MakeAllInvisible()
-        FixCupLxcFileFormatWork2()
+        RewriteCupLxcFile()
 
     End Sub
     Private Sub VersionLabel_Click(sender As Object, e As EventArgs) Handles VersionLabel.Click

@@ -3,7 +3,7 @@ Partial Public Class Form1
 
     Dim t%
 
-    Private Sub CheckImagesUsed2()
+    Private Sub WriteImageReports()
         Dim WayPointName(10000) As Object, ProtectedImage(10000) As Object, UnreferencedImage(10000) As Object, MyFile As Object, y As Object, z As Object
 
         fso = CreateObject("Scripting.FileSystemObject")
@@ -310,7 +310,7 @@ doitagain:
 
         WriteVariables()
 
-        CheckImagesUsed2()
+        WriteImageReports()
 
         MakeAllInvisible()
 
@@ -324,7 +324,7 @@ doitagain:
 
         MakeAllInvisible()
 
-        CheckImagesUsed2()
+        WriteImageReports()
 
         FinishReports()
 
