@@ -38,7 +38,7 @@ Partial Public Class Form1
         ' For example, "Sites.cup" becomes "Sites Updated.cup", or "Sites Updated Box " & BoarderBoxString & ".cup"
         ' with the boundaries box ticked, as WriteFile names it. Mid keeps the
         ' text after the last backslash, or the whole path if there is none.
-        ResultText = "Finished Creating " & vbCrLf & vbCrLf & Mid(strCupxFile, InStrRev(strCupxFile, "\") + 1, 500) & vbCrLf & vbCrLf & nn & " Waypoints have been included And " & a & vbCrLf & vbCrLf & " A New " & FileKey & " file has been created for you named " & vbCrLf & vbCrLf & Strings.Left(CupFileLabel.Text, Len(CupFileLabel.Text) - 4) & " Updated" & If(CheckBox1.Checked, " Box " & BoarderBoxString, "") & FileKey
+        ResultText = "Finished Creating " & vbCrLf & vbCrLf & Mid(strCupxFile, InStrRev(strCupxFile, "\") + 1, 500) & vbCrLf & vbCrLf & IncludedWaypoints & " Waypoints have been included And " & a & vbCrLf & vbCrLf & " A New " & FileKey & " file has been created for you named " & vbCrLf & vbCrLf & Strings.Left(CupFileLabel.Text, Len(CupFileLabel.Text) - 4) & " Updated" & If(CheckBox1.Checked, " Box " & BoarderBoxString, "") & FileKey
         ProgressBar1.Refresh()
         OkButton.Visible = True
         ' The panel takes 75% by 45% of the form at offset 10%/16%. A 1000x800 form gives a

@@ -158,7 +158,7 @@ Partial Public Class Form1
 
         ProgressBar1.Value = 8
 
-        MyChar = Chr(34)
+        QuoteChar = Chr(34)
 
         FilePath = TextFilePath & "TempForChecking.cup"
 
@@ -334,11 +334,11 @@ Partial Public Class Form1
 
                             If t = NameNum Then
 
-                                If Strings.Left(b, 1).Contains(MyChar) Or Strings.Right(b, 1).Contains(MyChar) And Not (b = "") Then
+                                If Strings.Left(b, 1).Contains(QuoteChar) Or Strings.Right(b, 1).Contains(QuoteChar) And Not (b = "") Then
                                     ' A quoted name may hold commas, so the field is extended to
                                     ' just past the closing quote. If no quote is found, InStr
                                     ' gives 0, n2 becomes 1, and the next comma is used instead.
-                                    n2 = InStr(n1 + 1, a, MyChar) + 1
+                                    n2 = InStr(n1 + 1, a, QuoteChar) + 1
                                     If n2 = 1 Then
                                         n2 = InStr(n1 + 1, a, ",")
                                     End If
@@ -347,11 +347,11 @@ Partial Public Class Form1
 
                                 ' Wrapping then stripping one outer quote pair leaves a field
                                 ' quoted at both ends unchanged.
-                                If Strings.Left(b, 1).Contains(MyChar) Or Strings.Right(b, 1).Contains(MyChar) Then
-                                    b = MyChar & b & MyChar
+                                If Strings.Left(b, 1).Contains(QuoteChar) Or Strings.Right(b, 1).Contains(QuoteChar) Then
+                                    b = QuoteChar & b & QuoteChar
                                 End If
 
-                                If Strings.Left(b, 2).Contains(MyChar & MyChar) Then
+                                If Strings.Left(b, 2).Contains(QuoteChar & QuoteChar) Then
                                     b = Mid(b, 2, Len(b) - 2)
                                 End If
                             ElseIf t = FreqNum - 1 Or t = FreqNum - 2 Then
@@ -377,34 +377,34 @@ Partial Public Class Form1
                                 ' early. The field is re-read through its closing quote. Example:
                                 ' "122,500" becomes "122.500", is formatted to 3 decimals and is
                                 ' requoted.
-                                If Strings.Left(b, 1).Contains(MyChar) Or Strings.Right(b, 1).Contains(MyChar) And Not b = "" Then
-                                    n2 = InStr(n1 + 1, a, MyChar) + 1
+                                If Strings.Left(b, 1).Contains(QuoteChar) Or Strings.Right(b, 1).Contains(QuoteChar) And Not b = "" Then
+                                    n2 = InStr(n1 + 1, a, QuoteChar) + 1
                                     b = Mid(a, n1, n2 - n1)
                                     c = InStr(1, b, ",")
                                     If c > 0 Then
                                         b = Strings.Left(b, c - 1) & "." & Mid(b, c + 1, 20)
                                     End If
-                                    If Strings.Left(b, 1).Contains(MyChar) Then
+                                    If Strings.Left(b, 1).Contains(QuoteChar) Then
                                         b = Mid(b, 2, Len(b) - 2)
                                     End If
                                     b = Decimal.Parse(b, CultureInfo.InvariantCulture).ToString("0.000", CultureInfo.InvariantCulture)
-                                    b = MyChar & b & MyChar
+                                    b = QuoteChar & b & QuoteChar
                                     ' Pins freq to output column 11 even if the source has no
                                     ' rwwidth column, where p would otherwise still be 10.
                                     p = 11
                                 End If
                             ElseIf t = DescNum Then
-                                If Strings.Left(b, 1).Contains(MyChar) Or Strings.Right(b, 1).Contains(MyChar) And Not (b = "") Then
-                                    n2 = InStr(n1 + 1, a, MyChar) + 1
+                                If Strings.Left(b, 1).Contains(QuoteChar) Or Strings.Right(b, 1).Contains(QuoteChar) And Not (b = "") Then
+                                    n2 = InStr(n1 + 1, a, QuoteChar) + 1
                                     If n2 = 1 Then
                                         n2 = InStr(n1 + 1, a, ",")
                                     End If
                                     b = Mid(a, n1, n2 - n1)
                                 End If
-                                If Strings.Left(b, 1).Contains(MyChar) Or Strings.Right(b, 1).Contains(MyChar) Then
-                                    b = MyChar & b & MyChar
+                                If Strings.Left(b, 1).Contains(QuoteChar) Or Strings.Right(b, 1).Contains(QuoteChar) Then
+                                    b = QuoteChar & b & QuoteChar
                                 End If
-                                If Strings.Left(b, 2).Contains(MyChar & MyChar) Then
+                                If Strings.Left(b, 2).Contains(QuoteChar & QuoteChar) Then
                                     b = Mid(b, 2, Len(b) - 2)
                                 End If
                                 If Not t = 12 Then
@@ -413,7 +413,7 @@ Partial Public Class Form1
                             Else
                                 ' The code field loses its outer quotes when either end has one.
                                 If t = 2 Then
-                                    If Strings.Left(b, 1).Contains(MyChar) Or Strings.Right(b, 1).Contains(MyChar) Then
+                                    If Strings.Left(b, 1).Contains(QuoteChar) Or Strings.Right(b, 1).Contains(QuoteChar) Then
                                         b = Mid(b, 2, Len(b) - 2)
                                     End If
                                 End If
@@ -470,8 +470,8 @@ Partial Public Class Form1
 
                                 ' This also runs after clearing, so a removed picture is written
                                 ' as "".
-                                If Not Strings.Left(b, 1).Contains(MyChar) Or Not Strings.Right(b, 1).Contains(MyChar) Then
-                                    b = MyChar & b & MyChar
+                                If Not Strings.Left(b, 1).Contains(QuoteChar) Or Not Strings.Right(b, 1).Contains(QuoteChar) Then
+                                    b = QuoteChar & b & QuoteChar
                                 End If
                             End If
                         End If
@@ -603,10 +603,10 @@ Partial Public Class Form1
 
         GetLatLongCoord(MinLat, MaxLat, MinLong, MaxLong)
 
-        m = "Finished Correcting" & vbCr & vbLf
+        CorrectionMessage = "Finished Correcting" & vbCr & vbLf
 
         If CopyOfPicsRemoved > 0 Then
-            m = m & "NOTE:- " & CopyOfPicsRemoved & " " & Chr(34) & "Copy of pics" & Chr(34) & " Filenames Removed - not valid!"
+            CorrectionMessage = CorrectionMessage & "NOTE:- " & CopyOfPicsRemoved & " " & Chr(34) & "Copy of pics" & Chr(34) & " Filenames Removed - not valid!"
         End If
 
         ' Closing flushes both writers before the files are used.

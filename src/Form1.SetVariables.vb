@@ -10,7 +10,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Sub SetVariables()
-        MyChar = Chr(34) ' Quote character
+        QuoteChar = Chr(34) ' Quote character
         ' Settings live in the user's Documents\CupX Tools folder.
         IniPath = Environ("USERPROFILE") & "\Documents\CupX Tools"
         fso = CreateObject("Scripting.FileSystemObject")

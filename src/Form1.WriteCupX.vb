@@ -69,7 +69,7 @@ Partial Public Class Form1
 
         fso = CreateObject("Scripting.FileSystemObject")
         PicsPath = TextFilePath & "New Images\pics"
-        MyChar = Chr(34)
+        QuoteChar = Chr(34)
         FileName = CurrentCupFile
         CorrectFrequencies()
 
@@ -109,7 +109,7 @@ Partial Public Class Form1
 
         t = 1
         tt = 0
-        nn = 0
+        IncludedWaypoints = 0
 
         xx = ""
         c = Nothing
@@ -182,7 +182,7 @@ Partial Public Class Form1
                         c = Microsoft.VisualBasic.Left(c, Len(c) - 1)
                         MyFile.writeline(c)
                         MyFile2.writeline(c)
-                        nn += 1
+                        IncludedWaypoints += 1
                     Else
                         ' Jumps past the row advance, so the same row is read again at the next
                         ' column until all 15 are joined.

@@ -81,7 +81,7 @@ Partial Public Class Form1
     Dim CupFileExtn As String
     Dim PicsPath As String
     Dim strHDLocation As String
-    Dim MyChar As String
+    Dim QuoteChar As String
     Dim JBExternalProcess As String
     ReadOnly CancelButton1Result As String
     Dim OKButtonResult As String
@@ -100,7 +100,7 @@ Partial Public Class Form1
     Dim PicsNum As Integer
     Dim bb As Integer
     Dim xx
-    Dim nn
+    Dim IncludedWaypoints
     Dim xxx
     Dim FileName2
     Dim ImageFolderLocationRoot
@@ -136,7 +136,7 @@ Partial Public Class Form1
     ReadOnly FilePath2
     Dim DateWarning
     Dim PicsWarning
-    Dim m
+    Dim CorrectionMessage
     Dim MyFile3
     Dim IniPath
     Dim UserDataWarning
