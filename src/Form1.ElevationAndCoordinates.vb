@@ -120,31 +120,31 @@ Partial Public Class Form1
     End Sub
 
     Private Function ConvertSeeYouLatOrLongToDecimalDegrees(SeeYouLatOrLong As String) As String
-        Dim NorS_OrEorW, Deg_Lat2, Deg_Lat3, Deg_Lat4, LatorLong_A
+        Dim NorS_OrEorW, Coordinate, Degrees, WholeMinutes, PointPos
         Dim DegreeString As Object = ""
         ' The hemisphere letter is the second-to-last character, and the last two characters are
         ' dropped before parsing, so the input must end with one character after N, S, E or W.
         NorS_OrEorW = Mid$(SeeYouLatOrLong, Len(SeeYouLatOrLong) - 1, 1)
-        Deg_Lat2 = Strings.Left(SeeYouLatOrLong, Len(SeeYouLatOrLong) - 2)
-        LatorLong_A = InStr(1, Deg_Lat2, ".", CompareMethod.Binary)
+        Coordinate = Strings.Left(SeeYouLatOrLong, Len(SeeYouLatOrLong) - 2)
+        PointPos = InStr(1, Coordinate, ".", CompareMethod.Binary)
         If NorS_OrEorW = "S" Or NorS_OrEorW = "N" Then
             ' Latitudes take two degree digits. Any letter other than N or S is treated as a
             ' longitude with three.
-            Deg_Lat3 = CDec(Strings.Left(Deg_Lat2, 2))
-            DegreeString = Strings.Left(Deg_Lat2, 2)
+            Degrees = CDec(Strings.Left(Coordinate, 2))
+            DegreeString = Strings.Left(Coordinate, 2)
         Else
-            Deg_Lat3 = CDec(Strings.Left(Deg_Lat2, 3))
-            DegreeString = Strings.Left(Deg_Lat2, 3)
+            Degrees = CDec(Strings.Left(Coordinate, 3))
+            DegreeString = Strings.Left(Coordinate, 3)
 
         End If
         ' Minutes start two characters before the decimal point and are rounded to whole minutes,
         ' padded to two digits. Rounding goes to even, so 30.5 gives "30" and 30.7 gives "31".
         ' Val reads the point as the decimal point, whatever the current culture.
-        Deg_Lat4 = Strings.Right("0" & Math.Round(CDec(Val(Mid(Deg_Lat2, LatorLong_A - 2, 50))), 0), 2)
-        ImageLatLong = DegreeString & Deg_Lat4 & NorS_OrEorW
+        WholeMinutes = Strings.Right("0" & Math.Round(CDec(Val(Mid(Coordinate, PointPos - 2, 50))), 0), 2)
+        ImageLatLong = DegreeString & WholeMinutes & NorS_OrEorW
         ' For example, degrees 51 with minutes 30.500 gives 51 + 30.5/60 = 51.5083...
-        Dim Minutes As Object = CDec(Val(Mid(Deg_Lat2, LatorLong_A - 2, 50))) / 60
-        Dim DecimalDegrees As Object = Deg_Lat3 + Minutes
+        Dim Minutes As Object = CDec(Val(Mid(Coordinate, PointPos - 2, 50))) / 60
+        Dim DecimalDegrees As Object = Degrees + Minutes
         If NorS_OrEorW = "S" Or NorS_OrEorW = "W" Then
             DecimalDegrees = DecimalDegrees * (-1)
         End If

@@ -80,12 +80,12 @@ Partial Public Class Form1
         ProgressBar1.Maximum = 10
         ProgressBar1.Value = 5
 
-        Dim dataGotten0() As Byte
-        Dim dataGotten1() As Byte
-        Dim dataGotten2() As Byte
-        Dim CD As Integer
-        Dim CD3 As Integer
-        Dim CD4 As Integer
+        Dim HeaderBytes() As Byte
+        Dim PicsBytes() As Byte
+        Dim CupBytes() As Byte
+        Dim PicsStart As Integer
+        Dim CupStart As Integer
+        Dim CupLength As Integer
 
         Dim headerToFind() As Byte = {80, 75, 5, 6, 0} '50 4B 5 6 0
         Dim headerToFind2() As Byte = {80, 75, 3, 4, 20} '50 4B 3 4 14
@@ -94,14 +94,14 @@ Partial Public Class Form1
 
         PicsZipStart = SimpleBoyerMooreSearch(fileBytes, headerToFind2, 1)
         EndRecordStart = SimpleBoyerMooreSearch(fileBytes, headerToFind, 1)
-        ' Starting at EndRecordStart makes this find the first headerToFind2 after the first headerToFind, so
-        ' the split point lies past the picture archive's end rather than at its start.
+        ' Starting at EndRecordStart makes this find the first headerToFind2 after the first
+        ' headerToFind, so the split point lies past the picture archive's end rather than at its start.
         CupZipStart = SimpleBoyerMooreSearch(fileBytes, headerToFind2, EndRecordStart)
 
-        CD = Math.Ceiling(PicsZipStart)
+        PicsStart = Math.Ceiling(PicsZipStart)
 
-        CD3 = Math.Ceiling(CupZipStart)
-        CD4 = fileBytes.Length - CD3
+        CupStart = Math.Ceiling(CupZipStart)
+        CupLength = fileBytes.Length - CupStart
 
         If IO.File.Exists(TextFilePath & CupXName & " CupX Header.txt") Then
             Kill(TextFilePath & CupXName & " CupX Header.txt")
@@ -109,20 +109,20 @@ Partial Public Class Form1
 
         ' A header file is written only when bytes come before the first headerToFind2.
         If PicsZipStart > 1 Then
-            ReDim dataGotten0(CD - 1)
-            Array.Copy(fileBytes, dataGotten0, CD)
+            ReDim HeaderBytes(PicsStart - 1)
+            Array.Copy(fileBytes, HeaderBytes, PicsStart)
             MyFile6 = TextFilePath & CupXName & " CupX Header.txt"
-            My.Computer.FileSystem.WriteAllBytes(MyFile6, dataGotten0, False)
+            My.Computer.FileSystem.WriteAllBytes(MyFile6, HeaderBytes, False)
         End If
 
-        ' Picture archive is bytes CD to CD3 - 1. With CD = 100 and CD3 = 5000 that is 4900 bytes.
-        ' The waypoint archive is the rest: an 8000-byte file gives CD4 = 3000.
-        ReDim dataGotten1(CD3 - CD - 1)
-        ReDim dataGotten2(CD4 - 1)
-        Array.Copy(fileBytes, CD, dataGotten1, 0, CD3 - CD)
-        Array.Copy(fileBytes, CD3, dataGotten2, 0, CD4)
-        My.Computer.FileSystem.WriteAllBytes(MyFile3, dataGotten1, False)
-        My.Computer.FileSystem.WriteAllBytes(MyFile5, dataGotten2, False)
+        ' Picture archive is bytes PicsStart to CupStart - 1. With PicsStart = 100 and CupStart = 5000
+        ' that is 4900 bytes. The waypoint archive is the rest: an 8000-byte file gives CupLength = 3000.
+        ReDim PicsBytes(CupStart - PicsStart - 1)
+        ReDim CupBytes(CupLength - 1)
+        Array.Copy(fileBytes, PicsStart, PicsBytes, 0, CupStart - PicsStart)
+        Array.Copy(fileBytes, CupStart, CupBytes, 0, CupLength)
+        My.Computer.FileSystem.WriteAllBytes(MyFile3, PicsBytes, False)
+        My.Computer.FileSystem.WriteAllBytes(MyFile5, CupBytes, False)
         ProgressBar1.Value = 7
 
         If IO.File.Exists(TextFilePath & CupXName & " Unpacked.cup") Then
