@@ -220,7 +220,7 @@ Partial Public Class Form1
 #End Region
 
 
-#Region "                       Index files, get files, store files"
+#Region "                       Overview Map"
 
 
     Private Sub GetLatLongCoord(MinLat, MaxLat, MinLong, MaxLong)
