@@ -243,25 +243,25 @@ Partial Public Class Form1
                 While Not (n2 = 0)
                     b = Mid(a, n1 + 1, (n2 - n1) - 1)
                     If b = "name" Then
-                        NameNum = CInt(tt)
+                        NameNum = tt
                     End If
                     If b = "freq" Then
-                        FreqNum = CInt(tt)
+                        FreqNum = tt
                     End If
                     If b = "rwwidth" Then
                         WidthNum = tt
                     End If
                     If b = "desc" Then
-                        DescNum = CInt(tt)
+                        DescNum = tt
                     End If
                     If b = "date" Then
                         DateNum = tt
                     End If
                     If b = "userdata" Then
-                        UserDataNum = CInt(tt)
+                        UserDataNum = tt
                     End If
                     If b = "pics" Then
-                        PicsNum = CInt(tt)
+                        PicsNum = tt
                     End If
 
                     If n2 = 5000 Then

@@ -136,7 +136,7 @@ Partial Public Class Form1
                     n2 = InStr(n1, CheckForDeletion, ";")
                     If n2 = 0 Then n2 = 500
                     a = Mid(CheckForDeletion, n1, n2 - n1)
-                    If a <> "" AndAlso Not (IsInsideFolder(CStr(ImageFolderLocation), a) AndAlso IsInsideFolder(CStr(ImageFolderLocation2), a)) Then
+                    If a <> "" AndAlso Not (IsInsideFolder(ImageFolderLocation, a) AndAlso IsInsideFolder(ImageFolderLocation2, a)) Then
                         a = ""
                     End If
                     CheckIfGoogleImage()

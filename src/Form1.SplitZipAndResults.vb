@@ -98,9 +98,9 @@ Partial Public Class Form1
         ' headerToFind, so the split point lies past the picture archive's end rather than at its start.
         CupZipStart = SimpleBoyerMooreSearch(fileBytes, headerToFind2, EndRecordStart)
 
-        PicsStart = Math.Ceiling(PicsZipStart)
+        PicsStart = PicsZipStart
 
-        CupStart = Math.Ceiling(CupZipStart)
+        CupStart = CupZipStart
         CupLength = fileBytes.Length - CupStart
 
         If IO.File.Exists(TextFilePath & CupXName & " CupX Header.txt") Then
